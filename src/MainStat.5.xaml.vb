@@ -1,0 +1,6 @@
+Imports System.Windows.Controls
+
+Partial Public Class MainStat
+    Inherits Elysium.Controls.Window
+
+End Class

@@ -1,0 +1,9 @@
+Module SharedData
+    ''' <summary>
+    ''' One generator serves every draw; System.Random is not thread-safe.
+    ''' </summary>
+    Public rnd As New Random()
+    Public PitchCondition As PitchConditionData
+    Public CommentaryStatus As Boolean
+    Public TeamName As String
+End Module
