@@ -6,7 +6,7 @@ Public Class BallType
     ''' <summary>
     ''' Untyped parameters are converted to String on assignment.
     ''' </summary>
-    Public Sub New(ByVal Score, ByVal Text)
+    Public Sub New(ByVal Score, Optional ByVal Text = "")
         _Result = Score
         _Commentary = Text
     End Sub

@@ -12,20 +12,11 @@ Module Load
     Public SeriesTeam2Rating As New Dictionary(Of String, Integer)
 
     Public CrColours As New List(Of SolidColorBrush)
-    Public TeamInt As New List(Of String)
-    ''' <summary>
-    ''' A temporary store for incoming Command Args and parameters
-    ''' </summary>
-    Public CommandArgs As Object = Nothing
 
     ''' <summary>
     ''' Built from the embedded players resource on first access to this module.
     ''' </summary>
     Public Players As New PlayerContainer(My.Resources.Players)
-
-    Public Sub MBox(ByVal MText As String, ByVal MBtn As MessageBoxButton, ByVal MIcon As MessageBoxImage)
-        MessageBox.Show(MText, My.Application.Info.Title, MBtn, MIcon)
-    End Sub
 
     ''' <summary>
     ''' Appends every public static brush from Brushes to CrColours, so calling it twice duplicates

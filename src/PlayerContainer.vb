@@ -11,12 +11,12 @@ Public Class PlayerContainer
         For Each line As String In Resources.Players.Split(Convert.ToChar(10))
             Dim player As New Player(line)
             ' Names are dictionary keys, so a repeated name makes Add throw.
-            Players.Add(player.Name, player)
-            _PlayerNames.Add(player.Name)
-            If Not _PlayerCountries.ContainsKey(player.Country) Then
-                _PlayerCountries(player.Country) = New ObjectModel.Collection(Of String)
+            Players.Add(player.CrName, player)
+            _PlayerNames.Add(player.CrName)
+            If Not _PlayerCountries.ContainsKey(player.CrCountry) Then
+                _PlayerCountries(player.CrCountry) = New ObjectModel.Collection(Of String)
             End If
-            _PlayerCountries(player.Country).Add(player.Name)
+            _PlayerCountries(player.CrCountry).Add(player.CrName)
         Next
     End Sub
 
@@ -37,10 +37,10 @@ Public Class PlayerContainer
         For Each player As Player In Players.Values
             ' Birth values without "/" are skipped. Others must start with numeric day/month, or
             ' CInt throws.
-            If player.Birth.Contains("/") Then
-                Dim splitBirth As String() = player.Birth.Split("/")
+            If player.CrBirth.Contains("/") Then
+                Dim splitBirth As String() = player.CrBirth.Split("/")
                 If CInt(splitBirth(0)) = day And CInt(splitBirth(1)) = month Then
-                    names.Add(player.Name)
+                    names.Add(player.CrName)
                 End If
             End If
         Next

@@ -70,8 +70,7 @@ Namespace My
         ''' <summary>
         ''' Contains the wpf windows added to this project in a convenient, strongly typed way.
         ''' </summary>
-        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never), _
-         Global.Microsoft.VisualBasic.MyGroupCollection("System.Windows.Window", "Create__Instance__", "Dispose__Instance__", "My.MyWpfExtenstionModule.Windows")> _
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
         Friend NotInheritable Class MyWindows
 
             <Global.System.Diagnostics.DebuggerHidden()> _
@@ -111,7 +110,6 @@ Namespace My
             ''' ThreadStatic makes the creation guard per thread, so creating the same window type
             ''' on two threads does not trip it.
             ''' </summary>
-            <Global.System.Diagnostics.DebuggerHidden()> _
             <Global.System.ThreadStatic()> _
             Private Shared s_WindowBeingCreated As Global.System.Collections.Hashtable
 

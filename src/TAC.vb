@@ -1,0 +1,3 @@
+Public Class TAC
+    Inherits System.Windows.Window
+End Class
