@@ -11,114 +11,15 @@ Partial Public Class Main
     Dim ProgramName As String = System.Reflection.Assembly.GetExecutingAssembly.Location
     Private WithEvents commandtmr As New System.Windows.Threading.DispatcherTimer
 
-    Friend WithEvents WholeForm As System.Windows.Controls.Grid
-    Friend WithEvents MainTab As System.Windows.Controls.TabControl
-    Friend WithEvents NaName As System.Windows.Controls.Label
-    Friend WithEvents NaCountry As System.Windows.Controls.Label
-    Friend WithEvents NaBirthdate As System.Windows.Controls.Label
-    Friend WithEvents NaFirstTest As System.Windows.Controls.Label
-    Friend WithEvents NaLastTest As System.Windows.Controls.Label
-    Friend WithEvents NaDeath As System.Windows.Controls.Label
-    Friend WithEvents NaTestMatch As System.Windows.Controls.Label
-    Friend WithEvents StName As System.Windows.Controls.Label
-    Friend WithEvents StCountry As System.Windows.Controls.Label
-    Friend WithEvents StBirthdate As System.Windows.Controls.Label
-    Friend WithEvents StFirstTest As System.Windows.Controls.Label
-    Friend WithEvents StLastTest As System.Windows.Controls.Label
-    Friend WithEvents StDeath As System.Windows.Controls.Label
-    Friend WithEvents StTestMatch As System.Windows.Controls.Label
-    Friend WithEvents NaOvers As System.Windows.Controls.Label
-    Friend WithEvents NaMaidens As System.Windows.Controls.Label
-    Friend WithEvents NaRuns As System.Windows.Controls.Label
-    Friend WithEvents NaWicket As System.Windows.Controls.Label
-    Friend WithEvents NaAverage As System.Windows.Controls.Label
-    Friend WithEvents StOvers As System.Windows.Controls.Label
-    Friend WithEvents StMaidens As System.Windows.Controls.Label
-    Friend WithEvents StRuns As System.Windows.Controls.Label
-    Friend WithEvents StWicket As System.Windows.Controls.Label
-    Friend WithEvents StAverage As System.Windows.Controls.Label
-    Friend WithEvents NaBallsBowled As System.Windows.Controls.Label
-    Friend WithEvents NaEconomy As System.Windows.Controls.Label
-    Friend WithEvents NaBStrikeRate As System.Windows.Controls.Label
-    Friend WithEvents NaBBM As System.Windows.Controls.Label
-    Friend WithEvents NaBBI As System.Windows.Controls.Label
-    Friend WithEvents StBallsBowled As System.Windows.Controls.Label
-    Friend WithEvents StEconomy As System.Windows.Controls.Label
-    Friend WithEvents StBStrikeRate As System.Windows.Controls.Label
-    Friend WithEvents StBBM As System.Windows.Controls.Label
-    Friend WithEvents StBBI As System.Windows.Controls.Label
-    Friend WithEvents NaFiveWicket As System.Windows.Controls.Label
-    Friend WithEvents NaTenWicket As System.Windows.Controls.Label
-    Friend WithEvents NaBowlRate As System.Windows.Controls.Label
-    Friend WithEvents StFiveWicket As System.Windows.Controls.Label
-    Friend WithEvents StTenWicket As System.Windows.Controls.Label
-    Friend WithEvents StBowlRate As System.Windows.Controls.Label
-    Friend WithEvents NaInnings As System.Windows.Controls.Label
-    Friend WithEvents NaHighScore As System.Windows.Controls.Label
-    Friend WithEvents NaBatRuns As System.Windows.Controls.Label
-    Friend WithEvents NaNotOuts As System.Windows.Controls.Label
-    Friend WithEvents NaBallsFaced As System.Windows.Controls.Label
-    Friend WithEvents StInnings As System.Windows.Controls.Label
-    Friend WithEvents StHighScore As System.Windows.Controls.Label
-    Friend WithEvents StBatRuns As System.Windows.Controls.Label
-    Friend WithEvents StNotOuts As System.Windows.Controls.Label
-    Friend WithEvents StBallsFaced As System.Windows.Controls.Label
-    Friend WithEvents NaBatAve As System.Windows.Controls.Label
-    Friend WithEvents NaFifty As System.Windows.Controls.Label
-    Friend WithEvents NaHundred As System.Windows.Controls.Label
-    Friend WithEvents NaTwoHundred As System.Windows.Controls.Label
-    Friend WithEvents NaThreeHundred As System.Windows.Controls.Label
-    Friend WithEvents StBatAve As System.Windows.Controls.Label
-    Friend WithEvents StFifty As System.Windows.Controls.Label
-    Friend WithEvents StHundred As System.Windows.Controls.Label
-    Friend WithEvents StTwoHundred As System.Windows.Controls.Label
-    Friend WithEvents StThreeHundred As System.Windows.Controls.Label
-    Friend WithEvents NaFours As System.Windows.Controls.Label
-    Friend WithEvents NaSixes As System.Windows.Controls.Label
-    Friend WithEvents NaBatStrikeRate As System.Windows.Controls.Label
-    Friend WithEvents NaDucks As System.Windows.Controls.Label
-    Friend WithEvents NaParis As System.Windows.Controls.Label
-    Friend WithEvents StFours As System.Windows.Controls.Label
-    Friend WithEvents StSixes As System.Windows.Controls.Label
-    Friend WithEvents StBatStrikeRate As System.Windows.Controls.Label
-    Friend WithEvents StDucks As System.Windows.Controls.Label
-    Friend WithEvents StPairs As System.Windows.Controls.Label
-    Friend WithEvents NaBatRate As System.Windows.Controls.Label
-    Friend WithEvents NaCatches As System.Windows.Controls.Label
-    Friend WithEvents NaStumpings As System.Windows.Controls.Label
-    Friend WithEvents NaWicketRating As System.Windows.Controls.Label
-    Friend WithEvents StBatRate As System.Windows.Controls.Label
-    Friend WithEvents StCatches As System.Windows.Controls.Label
-    Friend WithEvents StStumpings As System.Windows.Controls.Label
-    Friend WithEvents StWicketRating As System.Windows.Controls.Label
-    Friend WithEvents TeamTab As System.Windows.Controls.TabControl
-    Friend WithEvents SelectTeamPanel As System.Windows.Controls.Grid
-    Friend WithEvents chkCommentary As System.Windows.Controls.CheckBox
-    Friend WithEvents btnCal As System.Windows.Controls.Button
-    Friend WithEvents TPlayer1 As System.Windows.Controls.Label
-    Friend WithEvents btnOpen1 As System.Windows.Controls.Button
-    Friend WithEvents btnSave1 As System.Windows.Controls.Button
-    Friend WithEvents TPlayer2 As System.Windows.Controls.Label
-    Friend WithEvents btnOpen2 As System.Windows.Controls.Button
-    Friend WithEvents btnSave2 As System.Windows.Controls.Button
-    Friend WithEvents T1Captain As System.Windows.Controls.ComboBox
-    Friend WithEvents T1WicketKeeper As System.Windows.Controls.ComboBox
-    Friend WithEvents T1OpeningBowler1 As System.Windows.Controls.ComboBox
-    Friend WithEvents T1OpeningBowler2 As System.Windows.Controls.ComboBox
-    Friend WithEvents Team1Box As System.Windows.Controls.ListBox
-    Friend WithEvents Delete1 As System.Windows.Controls.MenuItem
-    Friend WithEvents Captain1 As System.Windows.Controls.MenuItem
-    Friend WithEvents WicketKeeper1 As System.Windows.Controls.MenuItem
-    Friend WithEvents Opening1Bowler1 As System.Windows.Controls.MenuItem
-    Friend WithEvents Opening2Bowler1 As System.Windows.Controls.MenuItem
-    Friend WithEvents Move1 As System.Windows.Controls.MenuItem
-    Friend WithEvents Swap1 As System.Windows.Controls.MenuItem
-    Friend WithEvents Clear1 As System.Windows.Controls.MenuItem
-    Friend WithEvents CountryList As System.Windows.Controls.ListBox
-    Friend WithEvents SBox As System.Windows.Controls.TextBox
-
     Public Sub New()
         InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Checks for command-line teams on each tick, as MainStat's commandtmr_Tick does.
+    ''' </summary>
+    Private Sub commandtmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles commandtmr.Tick
+        LoadTeam()
     End Sub
 
     ''' <summary>
@@ -197,9 +98,9 @@ Partial Public Class Main
                 Me.StNotOuts.Content = PlayerInfo(4)
                 Me.StHighScore.Content = PlayerInfo(5)
                 ' CBool accepts "True"/"False" or a number (nonzero is True), and any other text
-                ' throws InvalidCastException. A true value marks the high score as not out by
-                ' appending "*".
-                If CBool(PlayerInfo(6)) = True Then Me.StHighScore.Content &= "*"
+                ' throws InvalidCastException. A false value marks the high score as not out by
+                ' appending "*", as Player does.
+                If Not CBool(PlayerInfo(6)) Then Me.StHighScore.Content &= "*"
                 Me.StBatRuns.Content = PlayerInfo(7)
                 Me.StBallsFaced.Content = PlayerInfo(8)
                 Me.StBatAve.Content = PlayerInfo(9)
