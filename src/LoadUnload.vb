@@ -28,7 +28,7 @@ Module LoadUnload
 
         AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf appexception
     End Sub
-    Public Sub MBox(MText As String, MBtn As MessageBoxButton, MIcon As MessageBoxImage)
+    Public Sub MBox(MText As String, Optional MBtn As MessageBoxButton = MessageBoxButton.OK, Optional MIcon As MessageBoxImage = MessageBoxImage.Information)
         MessageBox.Show(MText, My.Application.Info.Title, MBtn, MIcon)
     End Sub
 
@@ -44,7 +44,8 @@ Module LoadUnload
     Public Sub GetInternalPlayers()
         ' Splitting on line feed alone leaves any carriage return on each piece. An empty piece
         ' after a trailing line feed is also passed to Player.
-        For Each i In My.Resources.Players.Split(Chr(10))
+        CrText = My.Resources.Players.Split(Chr(10))
+        For Each i In CrText
             Dim tempplayer As New Player(i)
             CrArray.Add(tempplayer)
             Dim Brdate() As String

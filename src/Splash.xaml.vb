@@ -29,3 +29,34 @@ Public Class Application
 
     End Sub
 End Class
+
+Partial Public Class Splash
+    ''' <summary>
+    ''' Once the splash is on screen, the players are loaded, the first two team files among the
+    ''' arguments go to TeamInt for teams 1 and 2, and the saved interface opens; a missing or
+    ''' unknown style opens the selector.
+    ''' </summary>
+    Private Sub SplashShown(sender As Object, e As EventArgs) Handles Me.ContentRendered
+        LoadUnload.init()
+        LoadUnload.GetInternalPlayers()
+        Dim TeamNumber As Integer = 0
+        For Each Arg As String In CommandArgs
+            If Arg.EndsWith(".cstt") And TeamNumber < 2 Then
+                TeamInt.Add(TeamNumber & "," & Arg)
+                TeamNumber += 1
+            End If
+        Next
+        Select Case Convert.ToString(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\CrickStats", "InterfaceStyle", Nothing))
+            Case "1"
+                Dim MainWin As New MainStat
+                MainWin.Show()
+            Case "2"
+                Dim MainWin As New Main
+                MainWin.Show()
+            Case Else
+                Dim Selection As New InterfaceSelector
+                Selection.Show()
+        End Select
+        Close()
+    End Sub
+End Class
