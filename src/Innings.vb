@@ -107,7 +107,7 @@ Public Class Innings
                         UpdateBattingScorecard(_CrBatsman2, Wicket.Shorthand)
                     End If
                     ' Run outs are not credited to the bowler.
-                    If Wicket.ct <> "Run Out" Then
+                    If Wicket.ct <> "runout" Then
                         CrOver.Wickets += 1
                         ' The scorecard total covers earlier overs only, so this over's wickets
                         ' are added to pick the bowler's commentary line for this wicket.
@@ -274,12 +274,14 @@ Public Class Innings
     End Function
     ''' <summary>
     ''' Applies a scoring result to the over, the innings score, the lead, the partnership and the
-    ''' striker. The striker's card row is refreshed even on a dot ball so balls faced stay current.
+    ''' striker, who is not credited with byes or leg byes. The striker's card row is refreshed even
+    ''' on a dot ball so balls faced stay current.
     ''' </summary>
     Private Sub UpdateAfterRuns(ByVal Result As BallType, ByRef Score As Integer, ByRef CrOver As OverStats, ByVal BallNum As Integer, ByRef CrTeam As Team, ByRef CrOpposition As Team, ByRef Main As System.Text.StringBuilder, ByRef Highlights As System.Text.StringBuilder, ByRef Lead As Integer)
         Main.Append(Result.Result)
         ' Byes and leg byes always show their label, whatever the commentary setting.
         If CommentaryStatus Or Result.Commentary.Contains("Byes") Then Main.Append("  " & Result.Commentary)
+        Dim BatRuns As Integer = If(Result.Commentary.Contains("Byes"), 0, CInt(Result.Result))
         If Result.Result = 0 Then
             If CurrentBatsman = CrBatsman1.BattingNum Then
                 UpdateBattingScorecard(CrBatsman1)
@@ -292,10 +294,10 @@ Public Class Innings
 
                     ' Milestone commentary must run before the score is added below; it detects a
                     ' milestone from the score before the ball.
-                    BattingCommentry(Result.Result, _CrBatsman1.Score, CrTeam.BatStats.Item(CurrentBatsman).CrName, Main, Highlights)
+                    BattingCommentry(BatRuns, _CrBatsman1.Score, CrTeam.BatStats.Item(CurrentBatsman).CrName, Main, Highlights)
                 Else
 
-                    BattingCommentry(Result.Result, _CrBatsman2.Score, CrTeam.BatStats.Item(CurrentBatsman).CrName, Main, Highlights)
+                    BattingCommentry(BatRuns, _CrBatsman2.Score, CrTeam.BatStats.Item(CurrentBatsman).CrName, Main, Highlights)
                 End If
                 Main.Append(PartnershipCommentary(Result.Result))
             End If
@@ -304,24 +306,24 @@ Public Class Innings
             Lead += Result.Result
             Partnership += Result.Result
             If CurrentBatsman = _CrBatsman1.BattingNum Then
-                _CrBatsman1.Score += Result.Result
+                _CrBatsman1.Score += BatRuns
                 UpdateBattingScorecard(_CrBatsman1)
-                If Result.Result = 4 Then
+                If BatRuns = 4 Then
                     Highlights.Append(vbNewLine & Me.InningsOvers & "." & BallNum & "  " & CrOpposition.Bowlers.Item(Me.BowlerNumber).BowlName & " to " & CrTeam.BatStats.Item(Me.CurrentBatsman).CrName & ":  " & Result.Result & "   " & Result.Commentary)
                     _CrBatsman1.Fours += 1
-                ElseIf Result.Result = 6 Then
+                ElseIf BatRuns = 6 Then
                     Highlights.Append(vbNewLine & Me.InningsOvers & "." & BallNum & "  " & CrOpposition.Bowlers.Item(Me.BowlerNumber).BowlName & " to " & CrTeam.BatStats.Item(Me.CurrentBatsman).CrName & ":  " & Result.Result & "   " & Result.Commentary)
                     _CrBatsman1.Sixes += 1
                 ElseIf Result.Result = 1 Or Result.Result = 3 Then
                     CurrentBatsman = _CrBatsman2.BattingNum
                 End If
             Else
-                _CrBatsman2.Score += Result.Result
+                _CrBatsman2.Score += BatRuns
                 UpdateBattingScorecard(_CrBatsman2)
-                If Result.Result = 4 Then
+                If BatRuns = 4 Then
                     Highlights.Append(vbNewLine & Me.InningsOvers & "." & BallNum & " " & CrOpposition.Bowlers.Item(Me.BowlerNumber).BowlName & " to " & CrTeam.BatStats.Item(Me.CurrentBatsman).CrName & ":  " & Result.Result & "   " & Result.Commentary)
                     _CrBatsman2.Fours += 1
-                ElseIf Result.Result = 6 Then
+                ElseIf BatRuns = 6 Then
                     Highlights.Append(vbNewLine & Me.InningsOvers & "." & BallNum & " " & CrOpposition.Bowlers.Item(Me.BowlerNumber).BowlName & " to " & CrTeam.BatStats.Item(Me.CurrentBatsman).CrName & ":  " & Result.Result & "   " & Result.Commentary)
                     _CrBatsman2.Sixes += 1
                 ElseIf Result.Result = 1 Or Result.Result = 3 Then
@@ -1214,7 +1216,7 @@ Public Class Innings
                 Return New BallType(1)
             ElseIf RandomNumber < Six + Four + Three + Two + One + Dot Then
                 Return New BallType(0)
-            ElseIf RandomNumber < Six + Four + Three + Two + One + Dot + Wicket + NewBall Then
+            ElseIf RandomNumber < Six + Four + Three + Two + One + Dot + Wicket Then
                 Return New BallType("X", "Wicket") 'wicket
             ElseIf RandomNumber < Six + Four + Three + Two + One + Dot + Wicket + 2 Then
                 Return New BallType("Wide") 'wide

@@ -187,8 +187,8 @@ Partial Public Class Main
 
     'Handles MatchFinished event
     Private Sub MatchEnded(ByVal Margin As String, ByVal Team As String) Handles CrMatch.MatchFinished
-        ' "Draw" in Team marks a drawn match, and Margin is still shown in lblMargin.
-        If Team = "Draw" Then
+        ' A drawn match comes with "Draw" as its margin, and both are still shown below.
+        If Margin = "Draw" Then
             MBox("Draw", MessageBoxButton.OK, MessageBoxImage.Information)
             MainText.Text += "Draw"
         Else

@@ -260,7 +260,7 @@ Partial Public Class MainStat
 
     Private Sub MatchEnded(ByVal Margin As String, ByVal Team As String) Handles CrMatch.MatchFinished
         '   what happens when a match has ended, UI/text is set to the values and the total of match is loaded.
-        If Team = "Draw" Then
+        If Margin = "Draw" Then
             LoadUnload.MBox("Draw")
             MainText.Text &= "Draw"
         Else

@@ -107,7 +107,7 @@ Public Class Player
 
         ' Ratings come last because they read the properties set above, including the high score
         ' after any asterisk.
-        CrBowlRate = BowlRatingCalc(CrTestMatch, CrAverage, CrEconomy, CrBatStrikeRate, CrFiveWickets, CrTenWickets)
+        CrBowlRate = BowlRatingCalc(CrTestMatch, CrAverage, CrEconomy, CrBowlStrikeRate, CrFiveWickets, CrTenWickets)
         CrBatRate = BatRatingCalc(CrBatAve, CrBatStrikeRate, CrHighScore, CrFifty, CrHundred, CrTestMatch)
         CrFieldRate = WKRatingCalc(CrCatches, CrStumpings, CrTestMatch)
 
