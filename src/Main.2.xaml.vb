@@ -313,8 +313,8 @@ Partial Public Class Main
                                                      })
                 ' Cancel is a custom button, not a command button, so CommandButtonResult has no
                 ' value.
-                If Not Result.CommandButtonResult.HasValue Then 'No command button when "Cancel" is clicked
-                    Exit Sub
+                If Not Result.CommandButtonResult.HasValue Then 'No command button when "Cancel" is clicked, so this file is skipped
+                    Continue For
                 End If
                 ' Indexes follow the order of CommandButtons: 0 is "Team 1", 1 is "Team 2".
                 Select Case Result.CommandButtonResult 'Get the index of the button that was selected
@@ -396,10 +396,12 @@ Partial Public Class Main
 #Region "Building Teams"
     Private Sub ClearPlayers1()
         ClearPlayers(Team1Box, T1Captain, T1WicketKeeper, T1OpeningBowler1, T1OpeningBowler2)
+        TPlayer1.Content = "0"
     End Sub
 
     Private Sub ClearPlayers2()
         ClearPlayers(Team2Box, T2Captain, T2WicketKeeper, T2OpeningBowler1, T2OpeningBowler2)
+        TPlayer2.Content = "0"
     End Sub
     Private Sub ClearPlayers(ByVal List As ListBox, ByVal Captain As ComboBox, ByVal WicketKeeper As ComboBox, _
                              ByVal Opening1 As ComboBox, ByVal Opening2 As ComboBox)
@@ -435,13 +437,20 @@ Partial Public Class Main
             MBox("Input Was Not In Range 1 - " & List.Items.Count, MessageBoxButton.OK, MessageBoxImage.Warning)
             Exit Sub
         End If
-        'Keep the original row and the selected index before overwriting
-        Dim OriginalItem As Object = List.Items.Item(SwapRow - 1)
+        Dim SwapIndex As Integer = SwapRow - 1
         Dim SelectedRow As Integer = List.SelectedIndex
-        'This statement sets the cell number corresponding to the row number set above to the selected one.
-        List.Items.Item(SwapRow - 1) = List.SelectedItem
-        'This statement sets the selected row to the content of the original row
-        List.Items.Item(SelectedRow) = OriginalItem
+        'Nothing happens when no player is selected or the player would swap with itself
+        If SelectedRow < 0 Or SelectedRow = SwapIndex Then Exit Sub
+        Dim LowRow As Integer = Math.Min(SwapIndex, SelectedRow)
+        Dim HighRow As Integer = Math.Max(SwapIndex, SelectedRow)
+        Dim LowItem As Object = List.Items.Item(LowRow)
+        Dim HighItem As Object = List.Items.Item(HighRow)
+        'A player can't stand in two rows at once, so both are taken out, the higher row first so the lower keeps its index,
+        'and put back with the lower row first so the higher one lands in its own slot.
+        List.Items.RemoveAt(HighRow)
+        List.Items.RemoveAt(LowRow)
+        List.Items.Insert(LowRow, HighItem)
+        List.Items.Insert(HighRow, LowItem)
     End Sub
 
 

@@ -38,12 +38,15 @@ Partial Public Class Main
             Return False
         End If
 
-        ' The list is indexed by the keeper's position in its combo box, so the combo must hold
-        ' the players in the same order as the list. This check sees only the bowlers the user
+        ' The keeper's CheckBox is found by name. This check sees only the bowlers the user
         ' ticked, because the openers are not ticked until the loop below.
+        Dim KeeperTicked As Boolean = False
+        For Each ctrl As CheckBox In List.Items
+            If ctrl.Content = WicketKeeper.SelectedItem And ctrl.IsChecked = True Then KeeperTicked = True
+        Next
         If WicketKeeper.SelectedItem = OpeningBowler1.SelectedItem _
             Or WicketKeeper.SelectedItem = OpeningBowler2.SelectedItem _
-            Or List.Items(WicketKeeper.SelectedIndex).IsChecked = True Then
+            Or KeeperTicked Then
             MBox("Wicket Keeper Cannot Bowl", MessageBoxButton.OK, MessageBoxImage.Asterisk)
             Return False
         End If

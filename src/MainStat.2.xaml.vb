@@ -329,35 +329,35 @@ Partial Public Class MainStat
     End Sub
 
     Private Sub AddCaptain1()
-        T1Captain.SelectedItem = Team1Box.SelectedItem
+        T1Captain.SelectedItem = Team1Box.SelectedItem?.Content
     End Sub
 
     Private Sub AddCaptain2()
-        T2Captain.SelectedItem = Team2Box.SelectedItem
+        T2Captain.SelectedItem = Team2Box.SelectedItem?.Content
     End Sub
 
     Private Sub AddOpening11()
-        T1OpeningBowler1.SelectedItem = Team1Box.SelectedItem
+        T1OpeningBowler1.SelectedItem = Team1Box.SelectedItem?.Content
     End Sub
 
     Private Sub AddOpening12()
-        T2OpeningBowler1.SelectedItem = Team2Box.SelectedItem
+        T2OpeningBowler1.SelectedItem = Team2Box.SelectedItem?.Content
     End Sub
 
     Private Sub AddOpening21()
-        T1OpeningBowler2.SelectedItem = Team1Box.SelectedItem
+        T1OpeningBowler2.SelectedItem = Team1Box.SelectedItem?.Content
     End Sub
 
     Private Sub AddOpening22()
-        T2OpeningBowler2.SelectedItem = Team2Box.SelectedItem
+        T2OpeningBowler2.SelectedItem = Team2Box.SelectedItem?.Content
     End Sub
 
     Private Sub AddWicketKeeper1()
-        T1WicketKeeper.SelectedItem = Team1Box.SelectedItem
+        T1WicketKeeper.SelectedItem = Team1Box.SelectedItem?.Content
     End Sub
 
     Private Sub AddWicketKeeper2()
-        T2WicketKeeper.SelectedItem = Team2Box.SelectedItem
+        T2WicketKeeper.SelectedItem = Team2Box.SelectedItem?.Content
     End Sub
 
     Private Sub Save1()

@@ -380,9 +380,9 @@ Partial Public Class MainStat
                 Dim Result As TaskDialogInterop.TaskDialogResult = TaskDialogInterop.TaskDialog.Show(nextoptions)
 
                 ' Cancel is a custom button, not a command button, so choosing it or closing the
-                ' dialog leaves CommandButtonResult empty.
+                ' dialog leaves CommandButtonResult empty, and this file is skipped.
                 If Not Result.CommandButtonResult.HasValue Then
-                    Exit Sub
+                    Continue For
                 End If
                 ' Results 0 and 1 are positions in CommandButtons, so reordering "Team 1" and
                 ' "Team 2" there swaps which team gets loaded.
@@ -476,10 +476,12 @@ Partial Public Class MainStat
 
     Private Sub ClearPlayers1()
         ClearPlayers(Team1Box, T1Captain, T1WicketKeeper, T1OpeningBowler1, T1OpeningBowler2)
+        TPlayer1.Content = "0"
     End Sub
 
     Private Sub ClearPlayers2()
         ClearPlayers(Team2Box, T2Captain, T2WicketKeeper, T2OpeningBowler1, T2OpeningBowler2)
+        TPlayer2.Content = "0"
     End Sub
 
 End Class
