@@ -301,7 +301,7 @@ Public Class Innings
                 End If
                 Main.Append(PartnershipCommentary(Result.Result))
             End If
-            CrOver.Runs += Result.Result
+            CrOver.Runs += BatRuns
             Score += Result.Result
             Lead += Result.Result
             Partnership += Result.Result

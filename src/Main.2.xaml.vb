@@ -181,6 +181,8 @@ Partial Public Class Main
         lblMoM.Content = ""
         'Initialise match
         CrMatch = New Match(chkCommentary.IsChecked, Team1Box, Team2Box, T1OpeningBowler1, T1OpeningBowler2, T1WicketKeeper, T2OpeningBowler1, T2OpeningBowler2, T2WicketKeeper, "")
+        CrMatch.Team1.Captain = T1Captain.SelectedItem
+        CrMatch.Team2.Captain = T2Captain.SelectedItem
         RefreshUI()
         LengthCombo.Text = "Over"
     End Sub

@@ -87,8 +87,8 @@ Partial Public Class Main
     End Function
 
     ''' <summary>
-    ''' Fills ScoreGrid from a flat list holding seven values per batsman or eight per bowler. The
-    ''' count must be a multiple of that size, or indexing runs past the end.
+    ''' Fills ScoreGrid from a flat list holding seven values per batsman or eight per bowler,
+    ''' the bowlers followed by a four-cell Byes and Leg Byes row.
     ''' </summary>
     Private Sub ChangeScoreCard(ByVal Batting As Boolean, ByVal CrInnings As System.Collections.ArrayList, ByVal FallOfWicket As Generic.List(Of String))
         ScoreGrid.Items.Clear()
@@ -135,7 +135,8 @@ Partial Public Class Main
         Else
             Dim Row As Short = 1
 
-            For a = 0 To CrInnings.Count - 1 Step 8
+            ' The last four cells are the Byes and Leg Byes row, which is left out.
+            For a = 0 To CrInnings.Count - 5 Step 8
                 ' Entries whose second field is "0" get no row, and Row is not advanced, so the
                 ' remaining rows stay contiguous.
                 If CrInnings(a + 1).ToString = "0" Then Continue For

@@ -253,6 +253,8 @@ Partial Public Class MainStat
         lblMoM.Content = ""
         '   Then you can load an instance of match
         CrMatch = New Match(chkCommentary.IsChecked, Team1Box, Team2Box, T1OpeningBowler1, T1OpeningBowler2, T1WicketKeeper, T2OpeningBowler1, T2OpeningBowler2, T2WicketKeeper, cmbGround.SelectedItem.Content)
+        CrMatch.Team1.Captain = T1Captain.SelectedItem
+        CrMatch.Team2.Captain = T2Captain.SelectedItem
         '   And refresh the UI
         RefreshUI()
         LengthCombo.Text = "Over"

@@ -61,21 +61,21 @@ Public Class Match
             'Send message box
             LoadUnload.MBox("Team 1 Won The Toss And Chose To Bat First", MessageBoxButton.OK, MessageBoxImage.Information)
             'display result
-            Main.Append("Team 1 is batting First")
+            Main.Append(vbCrLf + "Team 1 is batting First")
         ElseIf _CoinToss = 2 Then
             'Send message box
             LoadUnload.MBox("Team 1 Won The Toss And Chose To Bowl First", MessageBoxButton.OK, MessageBoxImage.Information)
             'Display result
-            Main.Append("Team 2 is batting First")
+            Main.Append(vbCrLf + "Team 2 is batting First")
         ElseIf _CoinToss = 3 Then
             'Send message box
             LoadUnload.MBox("Team 2 Won The Toss And Chose To Bat First", MessageBoxButton.OK, MessageBoxImage.Information)
-            Main.Append("Team 2 is batting First")
+            Main.Append(vbCrLf + "Team 2 is batting First")
         ElseIf _CoinToss = 4 Then
             'Send message box
             LoadUnload.MBox("Team 2 Won The Toss And Chose To Bowl First", MessageBoxButton.OK, MessageBoxImage.Information)
             'Display result
-            Main.Append("Team 1 is batting First")
+            Main.Append(vbCrLf + "Team 1 is batting First")
         End If
         GroundData = New Grounds(Ground)
 
@@ -385,24 +385,24 @@ Public Class Match
         ' keeps the 40-wicket end and the Mod 10 innings boundary used by SimInnings in line. The
         ' branches are tried in batting order to find the innings in progress.
         If _CoinToss = 1 Or _CoinToss = 4 Then
-            If _Team1.Innings1.Wickets < 10 Then
+            If _Team1.Innings1.Wickets < 10 And _Team1.Innings1.Declared = False Then
                 _Team1.Innings1.Declared = True
                 TotalWickets += (10 - _Team1.Innings1.Wickets)
                 ResetInnings(Team1.Innings1, "Team 2 Innings 1")
                 RaiseEvent RefreshUI()
-            ElseIf _Team2.Innings1.Wickets < 10 Then
+            ElseIf _Team2.Innings1.Wickets < 10 And _Team2.Innings1.Declared = False Then
                 _Team2.Innings1.Declared = True
                 TotalWickets += (10 - _Team2.Innings1.Wickets)
                 ResetInnings(Team2.Innings1, "")
                 RaiseEvent RefreshUI()
-            ElseIf FollowOn = True And _Team2.Innings2.Wickets < 10 Then
+            ElseIf FollowOn = True And _Team2.Innings2.Wickets < 10 And _Team2.Innings2.Declared = False Then
                 ' A second-innings declaration needs a positive Lead for the batting side.
                 If Lead <= 0 Then LoadUnload.MBox("Cannot Declare Innings While Losing", MessageBoxButton.OK, MessageBoxImage.Error) : Exit Sub
                 _Team2.Innings2.Declared = True
                 TotalWickets += (10 - _Team2.Innings2.Wickets)
                 ResetInnings(Team2.Innings2, "Team 1 Innings 2")
                 RaiseEvent RefreshUI()
-            ElseIf _Team1.Innings2.Wickets < 10 And FollowOn = False Then
+            ElseIf _Team1.Innings2.Wickets < 10 And _Team1.Innings2.Declared = False And FollowOn = False Then
                 If Lead <= 0 Then LoadUnload.MBox("Cannot Declare Innings While Losing", MessageBoxButton.OK, MessageBoxImage.Error) : Exit Sub
                 _Team1.Innings2.Declared = True
                 TotalWickets += (10 - _Team1.Innings2.Wickets)
@@ -420,23 +420,23 @@ Public Class Match
             End If
         Else
             ' Mirror of the branch above for when Team 2 batted first.
-            If _Team2.Innings1.Wickets < 10 Then
+            If _Team2.Innings1.Wickets < 10 And _Team2.Innings1.Declared = False Then
                 _Team2.Innings1.Declared = True
                 TotalWickets += (10 - _Team2.Innings1.Wickets)
                 ResetInnings(Team2.Innings1, "Team 1 Innings 1")
                 RaiseEvent RefreshUI()
-            ElseIf _Team1.Innings1.Wickets < 10 Then
+            ElseIf _Team1.Innings1.Wickets < 10 And _Team1.Innings1.Declared = False Then
                 _Team1.Innings1.Declared = True
                 TotalWickets += (10 - _Team1.Innings1.Wickets)
                 ResetInnings(Team1.Innings1, "")
                 RaiseEvent RefreshUI()
-            ElseIf FollowOn = True And _Team1.Innings2.Wickets < 10 Then
+            ElseIf FollowOn = True And _Team1.Innings2.Wickets < 10 And _Team1.Innings2.Declared = False Then
                 If Lead <= 0 Then LoadUnload.MBox("Cannot Declare Innings While Losing", MessageBoxButton.OK, MessageBoxImage.Error) : Exit Sub
                 _Team1.Innings2.Declared = True
                 TotalWickets += (10 - _Team1.Innings2.Wickets)
                 ResetInnings(Team1.Innings2, "Team 2 Innings 2")
                 RaiseEvent RefreshUI()
-            ElseIf _Team2.Innings2.Wickets < 10 And FollowOn = False Then
+            ElseIf _Team2.Innings2.Wickets < 10 And _Team2.Innings2.Declared = False And FollowOn = False Then
                 If Lead <= 0 Then LoadUnload.MBox("Cannot Declare Innings While Losing", MessageBoxButton.OK, MessageBoxImage.Error) : Exit Sub
                 _Team2.Innings2.Declared = True
                 TotalWickets += (10 - _Team2.Innings2.Wickets)
@@ -512,9 +512,9 @@ Public Class Match
             LoadUnload.MBox("Input must be greater then zero", MessageBoxButton.OK, MessageBoxImage.Error)
         Else
             ' Wickets is a string converted on use, and the checks above accept 0 to 40. The loop
-            ' stops at exactly that total or at the end of the match.
+            ' stops at or past that total, as an over can take two wickets, or at the end of the match.
             Dim TotalSimWickets As Integer = TotalWickets + Wickets
-            While Not (TotalWickets = TotalSimWickets Or MatchDone)
+            While Not (TotalWickets >= TotalSimWickets Or MatchDone)
                 SimOver(SingleOver:=False)
             End While
             'Refresh GUI
@@ -820,7 +820,7 @@ Public Class Match
         For Each Player As Player In _Team1.BatStats
             If Player.CrName = _Team1.Captain Then
                 Team1 += Player.CrName & "(C), "
-            ElseIf Player.CrName = _Team1.WicketKeeper Then
+            ElseIf Player.CrName = _Team2.WicketKeeper Then
                 Team1 += Player.CrName & "(WK), "
             Else
                 Team1 += Player.CrName & ", "
@@ -829,7 +829,7 @@ Public Class Match
         For Each Player As Player In _Team2.BatStats
             If Player.CrName = _Team2.Captain Then
                 Team2 += Player.CrName & "(C), "
-            ElseIf Player.CrName = _Team2.WicketKeeper Then
+            ElseIf Player.CrName = _Team1.WicketKeeper Then
                 Team2 += Player.CrName & "(WK), "
             Else
                 Team2 += Player.CrName & ", "
@@ -844,7 +844,7 @@ Public Class Match
         RunHeader.FontStyle = FontStyles.Italic
         Dim RunTeams As New System.Windows.Documents.Run(Team1 & vbCrLf & Team2)
         RunTeams.FontSize = "30"
-        Dim RunResult As New System.Windows.Documents.Run("CrMatch Won By: " & WinningTeam & vbCrLf & "Winning Margin: " & Margin & vbCrLf & "Man Of The CrMatch: " & MoM & vbCrLf)
+        Dim RunResult As New System.Windows.Documents.Run("Match Won By: " & WinningTeam & vbCrLf & "Winning Margin: " & Margin & vbCrLf & "Man Of The Match: " & MoM & vbCrLf)
         RunResult.FontSize = "34"
         Dim RunSummary As New System.Windows.Documents.Run("Bowling Highlights: " & vbCrLf & BowlingData + vbCrLf + "Batting Highlights: " + vbCrLf + BattingData)
         RunSummary.FontSize = "30"

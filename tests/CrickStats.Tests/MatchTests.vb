@@ -24,6 +24,8 @@ Public Class MatchTests
                 Dim Card As ArrayList = .BowlingScoreCard
                 Dim Extras As Double = Val(Card(Card.Count - 3)) + Val(Card(Card.Count - 1)) + Total(Card, 8, 6, Bowlers) + Total(Card, 8, 7, Bowlers)
                 Assert.Equal(.Score, Total(.BattingScoreCard, 7, 2, 11) + Extras)
+                ' Byes and leg byes are not charged to the bowlers.
+                Assert.Equal(.Score, Total(Card, 8, 3, Bowlers) + Val(Card(Card.Count - 3)) + Val(Card(Card.Count - 1)))
                 Dim CardRunOuts As Integer = Enumerable.Range(1, 11).Count(Function(Row) CStr(.BattingScoreCard(Row * 7 + 1)).StartsWith("Run Out"))
                 Assert.Equal(10 - CardRunOuts, Total(Card, 8, 4, Bowlers))
                 RunOuts += CardRunOuts
