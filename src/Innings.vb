@@ -1122,8 +1122,8 @@ Public Class Innings
         End If
         ' Batsmen with factor 6 to 9 get more scoring shots and more wickets. The integer
         ' conversion rounds half to even, so 6 gives 3, while 7, 8 and 9 all give 4. Six, four,
-        ' two, one and wicket each gain d and dot loses d, a net gain of 4d, hence PitchFactor = 4
-        ' * d.
+        ' two, one and wicket each gain d and dot loses d, a net gain of 4d, which PitchFactor
+        ' gains too.
         If StrikeRateFactor > 5 And StrikeRateFactor < 10 Then
             Dim Difference As Integer = StrikeRateFactor / 2
             Six += Difference
@@ -1132,9 +1132,7 @@ Public Class Innings
             One += Difference
             Dot -= Difference
             Wicket += Difference
-            ' PitchFactor is assigned here, not added to, so from this point it no longer holds
-            ' the pitch value set above.
-            PitchFactor = 4 * Difference
+            PitchFactor += 4 * Difference
         ElseIf StrikeRateFactor = 5 Then
 
         Else
@@ -1148,7 +1146,7 @@ Public Class Innings
             One -= Difference
             Dot += Difference
             Wicket += Difference
-            PitchFactor = -2 * Difference
+            PitchFactor += -2 * Difference
         End If
         ' The keeper bonus goes to the wicket weight and the range together, keeping the extras
         ' bands aligned.
@@ -1262,7 +1260,7 @@ Public Class Innings
         _CrBatsman2 = New Batsman(1, CrTeam.BatStats.Item(1).CrName)
     End Sub
     'Write the Score card Data headers for future reference
-    Public Sub LoadScoreCard(ByVal CrTeam As Team)
+    Public Sub LoadScoreCard(ByVal CrTeam As Team, ByVal CrOpposition As Team)
         ' Each call appends, so call it once per innings. The bowling card is a flat list of
         ' 8-cell rows: name, overs, maidens, runs, wickets, economy, no balls, wides.
         _BowlingScoreCard.Add("Name")
@@ -1290,8 +1288,8 @@ Public Class Innings
                 _BattingScoreCard.Add(0)
             Next
         Next
-        For Each Bowler As Bowler In CrTeam.Bowlers
-            _BowlingScoreCard.Add(Bowler)
+        For Each Bowler As Bowler In CrOpposition.Bowlers
+            _BowlingScoreCard.Add(Bowler.BowlName)
             For i As Integer = 0 To 6
                 _BowlingScoreCard.Add(0)
             Next

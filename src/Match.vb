@@ -258,7 +258,7 @@ Public Class Match
         'If team 1 has finished its second innings
 
 
-        If (CoinToss = 1 Or CoinToss = 4 Or (FollowOn = True And (CoinToss = 2 Or CoinToss = 3))) And (Team1.Innings2.Wickets = 10 Or Team1.Innings2.Declared) Then
+        If ((CoinToss = 1 Or CoinToss = 4) Xor FollowOn = True) And (Team1.Innings2.Wickets = 10 Or Team1.Innings2.Declared) Then
             'Now we check whether team 2 wins
             If Team2.Innings1.Score + Team2.Innings2.Score >= (Team1.Innings1.Score + Team1.Innings2.Score) + 1 Then
                 ' A second-innings score of zero is treated as an innings win. The margin is the
@@ -273,7 +273,7 @@ Public Class Match
                 End If
                 MatchDone = True
             End If
-        ElseIf (CoinToss = 2 Or CoinToss = 3 Or (FollowOn = True And (CoinToss = 1 Or CoinToss = 4))) And (Team2.Innings2.Wickets = 10 Or Team2.Innings2.Declared) _
+        ElseIf ((CoinToss = 2 Or CoinToss = 3) Xor FollowOn = True) And (Team2.Innings2.Wickets = 10 Or Team2.Innings2.Declared) _
             Then
             'Now we check whether team 1 wins
             If Team1.Innings1.Score + Team1.Innings2.Score >= (Team2.Innings1.Score + Team2.Innings2.Score) + 1 Then
@@ -288,10 +288,10 @@ Public Class Match
         '40 wickets reached. Match is complete
 
         If TotalWickets = 40 Then
-            ' Forty wickets means all four innings are over. The side batting first, per CoinToss,
-            ' is reported as winning by runs when its aggregate is at least the other's. Otherwise
-            ' a draw is reported.
-            If CoinToss = 1 Or CoinToss = 4 Then
+            ' Forty wickets means all four innings are over. The side that bowled last, per
+            ' CoinToss and the follow-on, is reported as winning by runs when its aggregate is at
+            ' least the other's. Otherwise a draw is reported.
+            If (CoinToss = 1 Or CoinToss = 4) Xor FollowOn = True Then
                 If Team1.Innings1.Score + Team1.Innings2.Score >= Team2.Innings1.Score + Team2.Innings2.Score Then
                     RaiseEvent MatchFinished(Team1.Innings1.Score + Team1.Innings2.Score - (Team2.Innings1.Score + Team2.Innings2.Score) & " Runs", "Team 1")
                     MatchDone = True
@@ -619,8 +619,8 @@ Public Class Match
         ElseIf _Team2.Innings1.Wickets < 10 And Team2.Innings1.Declared = False Then
             _Team2.Innings1.Over(_Team2, _Team1, Main, HighLights, TotalWickets, Lead, MatchDone)
         Else
-            'Follow on is only possible after the first day
-            If _Team1.Innings1.Score >= _Team2.Innings1.Score + 300 And DayCount > 1 Then
+            'Follow on is only possible after the first day, and only as the second innings ends
+            If _Team1.Innings1.Score >= _Team2.Innings1.Score + 300 And DayCount > 1 And _Team2.Innings1.InningsFinished = False Then
                 FollowOn = True
             End If
             If FollowOn = True Then
@@ -673,8 +673,8 @@ Public Class Match
         ElseIf _Team1.Innings1.Wickets < 10 And Team1.Innings1.Declared = False Then
             _Team1.Innings1.Over(_Team1, _Team2, Main, HighLights, TotalWickets, Lead, MatchDone)
         Else
-            'Follow on is only possible after the first day
-            If _Team2.Innings1.Score >= _Team1.Innings1.Score + 300 And DayCount > 1 Then
+            'Follow on is only possible after the first day, and only as the second innings ends
+            If _Team2.Innings1.Score >= _Team1.Innings1.Score + 300 And DayCount > 1 And _Team1.Innings1.InningsFinished = False Then
                 FollowOn = True
             End If
             If FollowOn = True Then

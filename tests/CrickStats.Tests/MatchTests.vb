@@ -48,4 +48,76 @@ Public Class MatchTests
         Next
         Assert.True(Wides > 0)
     End Sub
+
+    <Fact>
+    Public Sub NoBallsComeWhenThePitchHelpsTheSpinners()
+        ' Spinners on a dry pitch bowl the new ball at batsmen with a strike rate of 70: the pitch
+        ' and the strike rate both widen the wicket band and the draw, so the extras keep their
+        ' places, the no ball last.
+        SharedData.CommentaryStatus = False
+        SharedData.rnd = New Random(7)
+        Dim Pitch As PitchConditionData = SharedData.PitchCondition
+        SharedData.PitchCondition = New PitchConditionData("Dry")
+        Dim NoBalls As Double = 0
+        For Innings As Integer = 1 To 30
+            Dim Batting As New Team, Bowling As New Team
+            For Number As Integer = 1 To 11
+                Dim Spinner As New Player("Spinner " & Number & ",NZL,40,70,8,154,False,2500,5000,40.32,12,5,0,0,300,10,70,3,0,300,60,900,30,30,1800,3,60,5/40,7/90,1,0,20,0,05/11/1980,,01/01/2002,01/01/2010,LH,H")
+                Batting.BatStats.Add(Spinner)
+                Bowling.BatStats.Add(Spinner)
+                If Number <= 4 Then Bowling.Bowlers.Add(New Bowler(Spinner.CrName) With {.Stats = Spinner})
+            Next
+            Batting.Innings1.LoadScoreCard(Batting, Bowling)
+            Batting.BatsmanInit(Batting)
+            BowlInnings(Batting, Bowling, 13)
+            NoBalls += Total(Batting.Innings1.BowlingScoreCard, 8, 6, 4)
+        Next
+        SharedData.PitchCondition = Pitch
+        Assert.True(NoBalls > 0)
+    End Sub
+
+    ''' <summary>
+    ''' Team 1 led by 350 on first innings. Ended on day 1, the lead has Team 1 bat again, and day 2
+    ''' coming during that innings changes nothing; ended on day 2, it enforces the follow-on.
+    ''' </summary>
+    <Fact>
+    Public Sub TheFollowOnIsDecidedAsTheSecondInningsEnds()
+        SharedData.CommentaryStatus = False
+        SharedData.rnd = New Random(2)
+        For Each BattingAgain As Boolean In {True, False}
+            Dim Match As Match = NewMatch(1)
+            AllOut(Match.Team1.Innings1, 400)
+            AllOut(Match.Team2.Innings1, 50)
+            Match.Team2.Innings1.InningsFinished = BattingAgain
+            Match.TotalWickets = 20
+            Match.DayCount = 2
+            Match.SimOver(SingleOver:=False)
+            Assert.Equal(Not BattingAgain, Match.FollowOn)
+            Assert.Equal(If(BattingAgain, 1, 0), Match.Team1.Innings2.InningsOvers)
+            Assert.Equal(If(BattingAgain, 0, 1), Match.Team2.Innings2.InningsOvers)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The side that followed on bowls the other out short of the target in the last innings, and
+    ''' is the only winner reported, by runs.
+    ''' </summary>
+    <Theory>
+    <InlineData(1)>
+    <InlineData(2)>
+    Public Sub ASideThatFollowedOnAndBowledLastWinsByRuns(CoinToss As Integer)
+        Dim Match As Match = NewMatch(CoinToss)
+        Match.FollowOn = True
+        Dim First As Team = If(CoinToss = 1, Match.Team1, Match.Team2)
+        Dim Second As Team = If(CoinToss = 1, Match.Team2, Match.Team1)
+        AllOut(First.Innings1, 400)
+        AllOut(Second.Innings1, 100)
+        AllOut(Second.Innings2, 350)
+        AllOut(First.Innings2, 40)
+        Match.TotalWickets = 40
+        Dim Results As New List(Of String)
+        AddHandler Match.MatchFinished, Sub(Margin, Winner) Results.Add(Winner & ": " & Margin)
+        Match.SimOver(SingleOver:=False)
+        Assert.Equal({If(CoinToss = 1, "Team 2", "Team 1") & ": 10 Runs"}, Results)
+    End Sub
 End Class

@@ -12,29 +12,49 @@ Module Sides
 
     ''' <summary>
     ''' England bat against Australia: each XI has its keeper (most stumpings) and four bowlers
-    ''' (most wickets), the two best of them opening.
+    ''' (most wickets), the two best of them opening. Both sides are set up for both innings, each
+    ''' holding the other side's keeper as Match.New does.
     ''' </summary>
     Public Function InningsSides() As Team()
         LoadPlayers()
         Dim Batting As New Team, Bowling As New Team
-        PickEleven(Batting, LoadUnload.CrEN)
-        Dim Keeper As String = PickEleven(Bowling, LoadUnload.CrAu)
-        With Batting.Innings1
-            .BattingScoreCard.AddRange({"Name", "How Out", "Runs", "Balls", "Four(s)", "Six(es)", "Strike Rate"})
-            For Each Batsman As Player In Batting.BatStats
-                .BattingScoreCard.AddRange({Batsman.CrName, "N/A", 0, 0, 0, 0, 0})
-            Next
-            .BowlingScoreCard.AddRange({"Name", "Over(s)", "Maiden(s)", "Run(s)", "Wicket(s)", "Economy", "No Balls(s)", "Wide(s)"})
-            For Each Bowler As Bowler In Bowling.Bowlers
-                .BowlingScoreCard.AddRange({Bowler.BowlName, 0, 0, 0, 0, 0, 0, 0})
-            Next
-            .BowlingScoreCard.AddRange({"Byes", "0", "Leg Byes", "0"})
-        End With
-        Batting.WicketKeeper = Keeper
-        Batting.WicketKeeperRating = LoadUnload.CrArray.First(Function(P) P.CrName = Keeper).CrFieldRate
-        Batting.BatsmanInit(Batting)
+        Bowling.WicketKeeper = PickEleven(Batting, LoadUnload.CrEN)
+        Batting.WicketKeeper = PickEleven(Bowling, LoadUnload.CrAu)
+        For Each Side As Team In {Batting, Bowling}
+            Dim Opposition As Team = If(Side Is Batting, Bowling, Batting)
+            Side.WicketKeeperRating = LoadUnload.CrArray.First(Function(P) P.CrName = Side.WicketKeeper).CrFieldRate
+            Side.Innings1.LoadScoreCard(Side, Opposition)
+            Side.Innings2.LoadScoreCard(Side, Opposition)
+            Side.BatsmanInit(Side)
+        Next
         Return {Batting, Bowling}
     End Function
+
+    ''' <summary>
+    ''' A match between the sides of InningsSides, England as Team 1, as Match.New leaves it after
+    ''' the toss, whose message boxes need WPF.
+    ''' </summary>
+    Public Function NewMatch(CoinToss As Integer) As Match
+        Dim Sides As Team() = InningsSides()
+        Dim Match As Match = Runtime.CompilerServices.RuntimeHelpers.GetUninitializedObject(GetType(Match))
+        Match.Team1 = Sides(0)
+        Match.Team2 = Sides(1)
+        Match.CoinToss = CoinToss
+        Match.DayCount = 1
+        Match.OverCount = 1
+        Match.Main = New Text.StringBuilder
+        Match.HighLights = New Text.StringBuilder
+        Return Match
+    End Function
+
+    ''' <summary>
+    ''' Ends an innings all out for the score, as the match finds it once the next one has begun.
+    ''' </summary>
+    Public Sub AllOut(Innings As Innings, Score As Integer)
+        Innings.Score = Score
+        Innings.Wickets = 10
+        Innings.InningsFinished = True
+    End Sub
 
     Private Function PickEleven(Side As Team, Country As List(Of Player)) As String
         Dim Keeper As Player = Country.OrderByDescending(Function(P) Val(P.CrStumpings)).First
