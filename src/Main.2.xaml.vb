@@ -119,14 +119,14 @@ Partial Public Class Main
                 My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\CrickStats")
             End If
 
-            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\CrickStats\shell\open\command", "(Default)", Nothing) = Nothing Then
+            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\CrickStats\shell\open\command", "", Nothing) = Nothing Then
             Else
-                My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\CrickStats")
+                My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\CrickStats")
             End If
 
-            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\CrickStats\CrickStats", "(Default)", Nothing) = Nothing Then
+            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\.cstt", "", Nothing) = Nothing Then
             Else
-                My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\CrickStats")
+                My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\.cstt")
             End If
 
             chkassociation.IsChecked = False
@@ -136,8 +136,8 @@ Partial Public Class Main
     'Changes File Association
     Private Sub ChgAssociation()
         If chkassociation.IsChecked = True Then
-            ' %1 is quoted so that a file path with spaces reaches the program as one argument.
-            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\shell\open\command", "", ProgramName & " " & Chr(34) & "%1" & Chr(34), RegistryValueKind.String)
+            ' The program's path and %1 are quoted so that paths with spaces stay whole.
+            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\shell\open\command", "", Chr(34) & ProgramName & Chr(34) & " " & Chr(34) & "%1" & Chr(34), RegistryValueKind.String)
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\DefaultIcon", "", ProgramName, RegistryValueKind.String)
             ' Maps .cstt to the CrickStats ProgID under the current user's Classes key only.
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\.cstt", "", "CrickStats", RegistryValueKind.String)
@@ -148,7 +148,7 @@ Partial Public Class Main
                 My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\CrickStats")
             End If
 
-            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\CrickStats\CrickStats", "", Nothing) = Nothing Then
+            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\.cstt", "", Nothing) = Nothing Then
             Else
                 My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\.cstt")
             End If

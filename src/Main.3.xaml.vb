@@ -393,9 +393,9 @@ Partial Public Class Main
                 Else
                     'See if players are valid
                     Dim Valid As Integer = 0 'Should be 11 once finished
-                    ' Even indices 0-24 give 13 entries: 11 players plus captain and opener 2.
-                    ' Every match with CrArray counts, and at least 11 are needed.
-                    For A As Integer = 0 To PlayerString.Length - 1 Step 2
+                    ' Even indices 0-20 are the 11 players. Every match with CrArray counts, and at
+                    ' least 11 are needed.
+                    For A As Integer = 0 To 20 Step 2
                         For Each B As Player In CrArray
                             If B.CrName = PlayerString(A) Then Valid = Valid + 1
                         Next

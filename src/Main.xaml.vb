@@ -76,10 +76,10 @@ Partial Public Class Main
 
         Dim PlayersString() As String = LoadUnload.CrText
         For Each s4 As String In PlayersString
-            ' This is a substring match, not an equality test on the name field. Every line that
-            ' contains PlayerName is processed, so later matches overwrite the labels and the last
-            ' matching line wins. If nothing matches, the labels are left unchanged.
-            If s4.Contains(PlayerName) Then
+            ' The name field must equal PlayerName. If names repeat, later matches overwrite the
+            ' labels and the last matching line wins. If nothing matches, the labels are left
+            ' unchanged.
+            If s4.Split(","c)(0) = PlayerName Then
                 ' The split has no quoting, so no field may contain a comma. Indices 1 to 36 are
                 ' read below, which means a matching line needs at least 37 fields or an
                 ' IndexOutOfRangeException is thrown partway through, with some labels already

@@ -442,8 +442,8 @@ Partial Public Class MainStat
 
         Dim Exist As Integer = 0
 
-        ' Thirteen even fields are tested, and at least 11 must match a name in CrArray.
-        For x = 0 To All.Length - 1 Step 2
+        ' The eleven player fields are tested, and at least 11 must match a name in CrArray.
+        For x = 0 To 20 Step 2
             For Each Play As Player In CrArray
                 If Play.CrName = All(x) Then
                     Exist += 1

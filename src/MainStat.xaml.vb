@@ -177,18 +177,18 @@ Partial Public Class MainStat
             End If
 
             '   Deletes the cstt association
-            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\CrickStats\shell\open\command", "(Default)", Nothing) = Nothing Then
+            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\CrickStats\shell\open\command", "", Nothing) = Nothing Then
                 '   Do nothing, 
             Else
                 '   Then delete them
-                My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\CrickStats")
+                My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\CrickStats")
             End If
 
-            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\CrickStats\CrickStats", "(Default)", Nothing) = Nothing Then
+            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\.cstt", "", Nothing) = Nothing Then
                 '   Do nothing, 
             Else
                 '   Then delete them
-                My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\CrickStats")
+                My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\.cstt")
             End If
             chkassociation.IsChecked = False
         End If
@@ -196,10 +196,10 @@ Partial Public Class MainStat
     Private Sub ChgAssociation()
         '   Set as default
         If chkassociation.IsChecked = True Then
-            ' Wrapping %1 in quotes passes a file path that contains spaces as one argument. These
+            ' Wrapping the program's path and %1 in quotes keeps paths with spaces whole. These
             ' keys sit under the current user's Classes, so the association affects only this
             ' user.
-            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\shell\open\command", "", ProgramName & " " & Chr(34) + "%1" + Chr(34), RegistryValueKind.String)
+            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\shell\open\command", "", Chr(34) & ProgramName & Chr(34) & " " & Chr(34) + "%1" + Chr(34), RegistryValueKind.String)
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\DefaultIcon", "", ProgramName, RegistryValueKind.String)
             ' The .cstt extension points at the CrickStats class whose open command and icon are
             ' set above.
@@ -213,7 +213,7 @@ Partial Public Class MainStat
                 My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\CrickStats")
             End If
 
-            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\CrickStats\CrickStats", "", Nothing) = Nothing Then
+            If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Classes\.cstt", "", Nothing) = Nothing Then
                 '   Do nothing, 
             Else
                 '   Then delete them

@@ -71,7 +71,7 @@ Public Class WicketType
                         SetProperties("stumped", "Wicket!" & vbCrLf & strCommentary, "st. " & WicketKeeper & ", b. " & bowler.Trim)
                     Else
                         Dim str() As String = My.Resources.BowledCommentary.Split(vbCrLf)
-                        SetProperties("bowled", "Wicket!" & vbCrLf & str(rnd.Next(0, str.Length - 1)).Trim, " b. " & bowler.Trim)
+                        SetProperties("bowled", "Wicket!" & vbCrLf & str(rnd.Next(0, str.Length)).Trim, " b. " & bowler.Trim)
                     End If
                 Case 16
                     Dim str() As String = My.Resources.RunOutCommentary.Split(vbCrLf)
