@@ -275,7 +275,7 @@ Public Class MainStatVM
     Private Sub UpdateBirthday()
         ' _Birthdays is replaced rather than edited. Collection raises no change events, so the
         ' explicit notification below is required.
-        _Birthdays = Load.Players.GetPlayersWithBirthday(CInt(BirthdayDay), CInt(BirthdayMonth))
+        _Birthdays = Load.Players.GetPlayersWithBirthday(CInt(Val(BirthdayDay)), CInt(Val(BirthdayMonth)))
         NotifyPropertyChanged("Birthdays")
     End Sub
 

@@ -544,12 +544,12 @@ Public Class Series
 
         'Team1 Innings1
         For Inc = 8 To CrMatchData.Team1.Innings1.BowlingScoreCard.Count - 5 Step 8
-            ' Only the first innings adds bowlers, and the list grows until it holds (Count - 12)
-            ' / 8 entries. For example, 44 entries give 4 bowlers read at Inc 8, 16, 24 and 32. A
-            ' row updates only when its name matches the entry at the same index, so a bowler
-            ' listed in another position is left out for that match.
+            ' A row past the bowlers already held adds one, so the list grows to the longest card.
+            ' For example, 44 entries give 4 bowlers read at Inc 8, 16, 24 and 32. A row updates
+            ' only when its name matches the entry at the same index, so a bowler listed in
+            ' another position is left out for that match.
             With CrMatchData.Team1.Innings1.BowlingScoreCard
-                If SeriesBowlingTeam1.Count < (CrMatchData.Team1.Innings1.BowlingScoreCard.Count - 12) / 8 Then
+                If SeriesBowlingTeam1.Count < Inc / 8 Then
                     SeriesBowlingTeam1.Add(New BowlingSummaryStats(.Item(Inc), .Item(Inc + 4), .Item(Inc + 2), .Item(Inc + 1), .Item(Inc + 3)))
                 Else
                     If SeriesBowlingTeam1.Item(Inc / 8 - 1).PlayerName = .Item(Inc) Then
@@ -561,10 +561,11 @@ Public Class Series
 
         'Team1 Innings2
         For Inc = 8 To CrMatchData.Team1.Innings2.BowlingScoreCard.Count - 5 Step 8
-            ' The second innings never adds bowlers, so its rows must not outnumber the bowlers
-            ' already held.
+            ' The second innings adds bowlers in the same way.
             With CrMatchData.Team1.Innings2.BowlingScoreCard
-                If SeriesBowlingTeam1.Item(Inc / 8 - 1).PlayerName = .Item(Inc) Then
+                If SeriesBowlingTeam1.Count < Inc / 8 Then
+                    SeriesBowlingTeam1.Add(New BowlingSummaryStats(.Item(Inc), .Item(Inc + 4), .Item(Inc + 2), .Item(Inc + 1), .Item(Inc + 3)))
+                ElseIf SeriesBowlingTeam1.Item(Inc / 8 - 1).PlayerName = .Item(Inc) Then
                     SeriesBowlingTeam1.Item(Inc / 8 - 1).Update(.Item(Inc + 4), .Item(Inc + 2), .Item(Inc + 1), .Item(Inc + 3))
                 End If
             End With
@@ -573,7 +574,7 @@ Public Class Series
         'Team2 Innings1
         For Inc = 8 To CrMatchData.Team2.Innings1.BowlingScoreCard.Count - 5 Step 8
             With CrMatchData.Team2.Innings1.BowlingScoreCard
-                If SeriesBowlingTeam2.Count < (CrMatchData.Team2.Innings1.BowlingScoreCard.Count - 12) / 8 Then
+                If SeriesBowlingTeam2.Count < Inc / 8 Then
                     SeriesBowlingTeam2.Add(New BowlingSummaryStats(.Item(Inc), .Item(Inc + 4), .Item(Inc + 2), .Item(Inc + 1), .Item(Inc + 3)))
                 Else
                     If SeriesBowlingTeam2.Item(Inc / 8 - 1).PlayerName = .Item(Inc) Then
@@ -586,7 +587,9 @@ Public Class Series
         'Team2 Innings2
         For Inc = 8 To CrMatchData.Team2.Innings2.BowlingScoreCard.Count - 5 Step 8
             With CrMatchData.Team2.Innings2.BowlingScoreCard
-                If SeriesBowlingTeam2.Item(Inc / 8 - 1).PlayerName = .Item(Inc) Then
+                If SeriesBowlingTeam2.Count < Inc / 8 Then
+                    SeriesBowlingTeam2.Add(New BowlingSummaryStats(.Item(Inc), .Item(Inc + 4), .Item(Inc + 2), .Item(Inc + 1), .Item(Inc + 3)))
+                ElseIf SeriesBowlingTeam2.Item(Inc / 8 - 1).PlayerName = .Item(Inc) Then
                     SeriesBowlingTeam2.Item(Inc / 8 - 1).Update(.Item(Inc + 4), .Item(Inc + 2), .Item(Inc + 1), .Item(Inc + 3))
                 End If
             End With

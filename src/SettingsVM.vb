@@ -23,7 +23,7 @@ Public Class SettingsVM
         End Get
         Set(value As Boolean)
             If value Then
-                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\shell\open\command", "", ProgramLocation & " ""%1""", RegistryValueKind.String)
+                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\shell\open\command", "", """" & ProgramLocation & """ ""%1""", RegistryValueKind.String)
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\CrickStats\DefaultIcon", "", ProgramLocation, RegistryValueKind.String)
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\.cstt", "", "CrickStats", RegistryValueKind.String)
             Else
@@ -66,21 +66,24 @@ Public Class SettingsVM
                MessageBoxButton.OK, MessageBoxImage.Asterisk)
         Using client As New WebClient()
             AddHandler client.DownloadStringCompleted, AddressOf VersionDownload
-            client.DownloadStringAsync(New Uri("http://updates.example/Version"))
+            client.DownloadStringAsync(New Uri("https://updates.example/Version"))
         End Using
     End Sub
 
     Private Sub VersionDownload(sender As Object, e As DownloadStringCompletedEventArgs)
-        If e.Result.Contains(Assembly.GetExecutingAssembly().GetName().Version.ToString()) Then
+        If e.Error IsNot Nothing Then
+            Load.MBox("Could not check for updates: " & e.Error.Message,
+                MessageBoxButton.OK, MessageBoxImage.Error)
+        ElseIf e.Result.Contains(Assembly.GetExecutingAssembly().GetName().Version.ToString()) Then
             Load.MBox("You Are Up To Date!",
                 MessageBoxButton.OK, MessageBoxImage.Asterisk)
         Else
             If MessageBox.Show("There is a new version, would you like to download?", My.Application.Info.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Question) = MessageBoxResult.Yes Then
-                Dim sfd As New SaveFileDialog() With {.DefaultExt = "*.zip|.zip"}
+                Dim sfd As New SaveFileDialog() With {.DefaultExt = ".zip"}
                 If sfd.ShowDialog() = True Then
                     Using downloader As New WebClient()
                         AddHandler downloader.DownloadFileCompleted, AddressOf FileDownload
-                        downloader.DownloadFileAsync(New Uri("http://updates.example/Program.zip"), sfd.FileName)
+                        downloader.DownloadFileAsync(New Uri("https://updates.example/Program.zip"), sfd.FileName)
                     End Using
                 End If
             End If
@@ -88,6 +91,10 @@ Public Class SettingsVM
     End Sub
 
     Private Sub FileDownload(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing Or e.Cancelled Then
+            Load.MBox("File Download Failed!", MessageBoxButton.OK, MessageBoxImage.Error)
+            Exit Sub
+        End If
         Load.MBox("File Download Succesful!",
                 MessageBoxButton.OK, MessageBoxImage.Asterisk)
     End Sub
