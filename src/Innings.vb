@@ -82,6 +82,8 @@ Public Class Innings
             End If
 
             Main.Append(vbNewLine & "Ball " & i & ": ")
+            ' Extras redraw their runs with the striker's difference.
+            Dim Difference As Integer = If(_CurrentBatsman = _CrBatsman1.BattingNum, Difference1, Difference2)
             ' The outcome is stored on the bowler before the hat-trick flags are read after the
             ' Select.
             CrOpposition.Bowlers(BowlerNumber).LastBall = Result.Result
@@ -135,22 +137,24 @@ Public Class Innings
                     i -= 1
                 Case "No Ball"
                     ' The no ball's own run goes to the extras count and the score. The ball is
-                    ' then redrawn until it gives runs, which are scored like a normal delivery.
+                    ' then redrawn until it gives runs, which are scored like a normal delivery,
+                    ' and, as with a wide, it does not use up one of the six.
                     Lead += 1
                     CrOver.NoBalls += 1
                     CrOver.Runs += 1
                     _Score += 1
-                    Dim Result2 As BallType = ResultOfBall(Difference1, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
+                    Dim Result2 As BallType = ResultOfBall(Difference, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
                     Do Until IsNumeric(Result2.Result)
-                        Result2 = ResultOfBall(Difference1, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
+                        Result2 = ResultOfBall(Difference, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
                     Loop
                     UpdateAfterRuns(Result2, _Score, CrOver, i, CrTeam, CrOpposition, Main, HighLights, Lead)
+                    i -= 1
                 Case "Bye"
-                    Dim Result2 As BallType = ResultOfBall(Difference1, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
+                    Dim Result2 As BallType = ResultOfBall(Difference, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
                     ' AndAlso matters: the numeric comparisons run only after IsNumeric passes, so
                     ' results such as "X" or "Wide" never reach them. Byes end up as 1 to 4.
                     Do Until IsNumeric(Result2.Result) AndAlso Result2.Result <> 0 AndAlso Result2.Result <> 6
-                        Result2 = ResultOfBall(Difference1, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
+                        Result2 = ResultOfBall(Difference, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
                     Loop
                     ' Text containing "Byes" is printed by UpdateAfterRuns even with commentary
                     ' off. "Leg Byes" matches too.
@@ -158,10 +162,10 @@ Public Class Innings
                     UpdateAfterRuns(Result2, _Score, CrOver, i, CrTeam, CrOpposition, Main, HighLights, Lead)
                     CrOver.Byes += Result2.Result
                 Case "Leg Bye"
-                    Dim Result2 As BallType = ResultOfBall(Difference1, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
+                    Dim Result2 As BallType = ResultOfBall(Difference, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
                     ' Leg byes can be 1, 2, 3, 4 or 6.
                     Do Until IsNumeric(Result2.Result) AndAlso Result2.Result <> 0
-                        Result2 = ResultOfBall(Difference1, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
+                        Result2 = ResultOfBall(Difference, ReturnBowlerType(CrOpposition.Bowlers.Item(_BowlerNumber).Stats.CrBowling), StrikeRate, CrTeam.WicketKeeperRating)
                     Loop
                     Result2.Commentary = "Leg Byes"
                     UpdateAfterRuns(Result2, _Score, CrOver, i, CrTeam, CrOpposition, Main, HighLights, Lead)

@@ -344,7 +344,7 @@ Public Class Match
                 Main.Append(vbCrLf + Commentary(SharedData.rnd.Next(0, Commentary.Length)))
             End If
             MaxOvers = SharedData.rnd.Next(90, 96)
-            OverCount = 1
+            OverCount = 0
         End If
 
         ' MatchDone is set before CheckEnd so no further over is bowled. CheckEnd then reports the
@@ -723,24 +723,26 @@ Public Class Match
         Dim HSPlayer As String = ""
         Dim MOMDone As Integer
         Dim WK As Integer
+        Dim MWRuns, HSBalls As Integer
         ' The thresholds start high and drop on each pass until something qualifies. Bowlers need
         ' more than 5 wickets, then more than 4, and so on. Batters need more than 100 runs, then
         ' more than 80. Once a threshold is below zero every row qualifies, so both loops end. WK
-        ' and MOMDone are passed ByRef and keep the best figures over all cards and passes.
+        ' and MOMDone, with the runs and balls that break ties, are passed ByRef and keep the best
+        ' figures over all cards and passes.
         Dim UsedWickets As Integer = 5
         Dim HS As Integer = 100
         While Wickets = ""
-            Wickets += LoadBowlingSummary(_Team1.Innings1.BowlingScoreCard, UsedWickets, WK, MWPlayer)
-            Wickets += LoadBowlingSummary(_Team2.Innings1.BowlingScoreCard, UsedWickets, WK, MWPlayer)
-            Wickets += LoadBowlingSummary(_Team1.Innings2.BowlingScoreCard, UsedWickets, WK, MWPlayer)
-            Wickets += LoadBowlingSummary(_Team2.Innings2.BowlingScoreCard, UsedWickets, WK, MWPlayer)
+            Wickets += LoadBowlingSummary(_Team1.Innings1.BowlingScoreCard, UsedWickets, WK, MWPlayer, MWRuns)
+            Wickets += LoadBowlingSummary(_Team2.Innings1.BowlingScoreCard, UsedWickets, WK, MWPlayer, MWRuns)
+            Wickets += LoadBowlingSummary(_Team1.Innings2.BowlingScoreCard, UsedWickets, WK, MWPlayer, MWRuns)
+            Wickets += LoadBowlingSummary(_Team2.Innings2.BowlingScoreCard, UsedWickets, WK, MWPlayer, MWRuns)
             UsedWickets = UsedWickets - 1
         End While
         While BattingScore = ""
-            BattingScore += LoadBattingSummary(_Team1.Innings1.BattingScoreCard, HS, HSPlayer, MOMDone)
-            BattingScore += LoadBattingSummary(_Team2.Innings1.BattingScoreCard, HS, HSPlayer, MOMDone)
-            BattingScore += LoadBattingSummary(_Team1.Innings2.BattingScoreCard, HS, HSPlayer, MOMDone)
-            BattingScore += LoadBattingSummary(_Team2.Innings2.BattingScoreCard, HS, HSPlayer, MOMDone)
+            BattingScore += LoadBattingSummary(_Team1.Innings1.BattingScoreCard, HS, HSPlayer, MOMDone, HSBalls)
+            BattingScore += LoadBattingSummary(_Team2.Innings1.BattingScoreCard, HS, HSPlayer, MOMDone, HSBalls)
+            BattingScore += LoadBattingSummary(_Team1.Innings2.BattingScoreCard, HS, HSPlayer, MOMDone, HSBalls)
+            BattingScore += LoadBattingSummary(_Team2.Innings2.BattingScoreCard, HS, HSPlayer, MOMDone, HSBalls)
             HS = HS - 20
         End While
         ' The best bowler is man of the match only when nobody reached 100 and the bowler took
@@ -753,9 +755,8 @@ Public Class Match
         End If
         RaiseEvent SummaryLoaded(MoM, BattingScore, Wickets)
     End Sub
-    Private Function LoadBowlingSummary(ByVal CrArray As ArrayList, ByVal WicketCount As Integer, ByRef MostWickets As String, ByRef MWPlayer As String) As String
+    Private Function LoadBowlingSummary(ByVal CrArray As ArrayList, ByVal WicketCount As Integer, ByRef MostWickets As String, ByRef MWPlayer As String, ByRef Wickets As Integer) As String
         Dim FutureVals As String = ""
-        Dim Wickets As Integer = 0
         Dim Overs As Integer = 0
         ' Starts at 8 to skip the header and steps one bowler row at a time, stopping at the byes
         ' cells.
@@ -785,9 +786,8 @@ Public Class Match
         Next
         Return FutureVals
     End Function
-    Private Function LoadBattingSummary(ByVal CrArray As ArrayList, ByVal Runs As Integer, ByRef HSPlayer As String, ByRef HighestScore As Integer) As String
+    Private Function LoadBattingSummary(ByVal CrArray As ArrayList, ByVal Runs As Integer, ByRef HSPlayer As String, ByRef HighestScore As Integer, ByRef Balls As Integer) As String
         Dim FutureVals As String = ""
-        Dim Balls As Integer = 0
         For i As Integer = 7 To CrArray.Count - 1 Step 7
             ' Offset 2 is runs and 3 is balls. On equal runs the innings from fewer balls is kept.
             If CrArray(i + 2) > HighestScore Then
@@ -872,7 +872,7 @@ Public Class Match
     End Sub
     Public Sub SaveResult(ByVal WinningTeam As String, Margin As String, MoM As String)
         Dim SaveDialog As New Microsoft.Win32.SaveFileDialog
-        SaveDialog.Filter = "WebPage |.html"
+        SaveDialog.Filter = "WebPage |*.html"
         ' Nothing is written when the dialog is cancelled.
         If SaveDialog.ShowDialog() <> True Then
             Exit Sub

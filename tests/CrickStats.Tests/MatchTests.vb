@@ -69,11 +69,56 @@ Public Class MatchTests
             Next
             Batting.Innings1.LoadScoreCard(Batting, Bowling)
             Batting.BatsmanInit(Batting)
-            BowlInnings(Batting, Bowling, 13)
-            NoBalls += Total(Batting.Innings1.BowlingScoreCard, 8, 6, 4)
+            Dim Bowled As String = BowlInnings(Batting, Bowling, 13).ToString
+            Dim Card As ArrayList = Batting.Innings1.BowlingScoreCard
+            NoBalls += Total(Card, 8, 6, 4)
+            ' A no ball, like a wide, is bowled again, so each over has six balls besides them.
+            Assert.Equal(CInt(13 * 6 + Total(Card, 8, 6, 4) + Total(Card, 8, 7, 4)), Text.RegularExpressions.Regex.Matches(Bowled, vbNewLine & "Ball ").Count)
         Next
         SharedData.PitchCondition = Pitch
         Assert.True(NoBalls > 0)
+    End Sub
+
+    ''' <summary>
+    ''' Stumps comes once the day's overs are bowled, on the second day as on the first.
+    ''' </summary>
+    <Fact>
+    Public Sub EachDayBowlsAllItsOvers()
+        SharedData.CommentaryStatus = False
+        SharedData.rnd = New Random(3)
+        Dim Match As Match = NewMatch(1)
+        ' The first day's length is still 0 here, so the first call brings stumps and bowls the
+        ' first over of day 2.
+        Match.OverCount = 0
+        Match.SimOver(SingleOver:=False)
+        Dim Overs As Integer = 1, DayLength As Integer
+        While Match.DayCount = 2 And Overs <= 96
+            DayLength = Match.OverCount
+            Match.SimOver(SingleOver:=False)
+            If Match.DayCount = 2 Then Overs += 1
+        End While
+        Assert.Equal(DayLength, Overs)
+    End Sub
+
+    ''' <summary>
+    ''' Two bowlers take five wickets on different cards, and two batsmen make the same score in
+    ''' different innings. The summary picks the bowler who gave fewer runs, or, with a hundred,
+    ''' the batsman who faced fewer balls.
+    ''' </summary>
+    <Theory>
+    <InlineData(90)>
+    <InlineData(120)>
+    Public Sub TiesAcrossScorecardsGoToFewerRunsOrBalls(TopScore As Integer)
+        Dim Match As Match = NewMatch(1)
+        Dim First As Innings = Match.Team1.Innings1, Second As Innings = Match.Team2.Innings1
+        First.BowlingScoreCard(8 + 3) = 80 : First.BowlingScoreCard(8 + 4) = 5
+        Second.BowlingScoreCard(8 + 3) = 40 : Second.BowlingScoreCard(8 + 4) = 5
+        First.BattingScoreCard(7 + 2) = TopScore : First.BattingScoreCard(7 + 3) = 150
+        Second.BattingScoreCard(7 + 2) = TopScore : Second.BattingScoreCard(7 + 3) = 100
+        Dim MoM As String = Nothing
+        AddHandler Match.SummaryLoaded, Sub(Man, Batting, Bowling) MoM = Man
+        Match.LoadSummary()
+        Assert.Equal(CStr(If(TopScore < 100, Second.BowlingScoreCard(8), Second.BattingScoreCard(7))), MoM)
     End Sub
 
     ''' <summary>

@@ -44,6 +44,7 @@ Module Sides
         Match.OverCount = 1
         Match.Main = New Text.StringBuilder
         Match.HighLights = New Text.StringBuilder
+        GetType(Match).GetField("GroundData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Match, New Grounds("Lords, London"))
         Return Match
     End Function
 
@@ -69,9 +70,9 @@ Module Sides
 
     ''' <summary>
     ''' Bowls the batting side's first innings as Team1BatFirst does, until ten wickets fall or
-    ''' the overs run out.
+    ''' the overs run out, and returns its ball-by-ball text.
     ''' </summary>
-    Public Sub BowlInnings(Batting As Team, Bowling As Team, Optional Overs As Integer = 500)
+    Public Function BowlInnings(Batting As Team, Bowling As Team, Optional Overs As Integer = 500) As Text.StringBuilder
         Dim Main As New Text.StringBuilder, HighLights As New Text.StringBuilder
         Dim TotalWickets, Lead As Integer
         Dim MatchDone As Boolean = False
@@ -79,7 +80,8 @@ Module Sides
             If Batting.Innings1.Wickets = 10 Then Exit For
             Batting.Innings1.Over(Batting, Bowling, Main, HighLights, TotalWickets, Lead, MatchDone)
         Next
-    End Sub
+        Return Main
+    End Function
 
     ''' <summary>
     ''' Adds up one column over the player rows of a scorecard, past its title row.
