@@ -374,7 +374,7 @@ Public Class Series
     Public Sub Save()
 
         Dim SW As New Microsoft.Win32.SaveFileDialog
-        SW.Filter = "WebPage |.html"
+        SW.Filter = "WebPage |*.html"
         ' ShowDialog returns a nullable Boolean. Cancelling gives False, and nothing is written.
         If SW.ShowDialog = False Then Exit Sub
 
