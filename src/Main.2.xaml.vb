@@ -345,22 +345,21 @@ Partial Public Class Main
         End If
         ' Only the second line of the file is read, as 26 comma-separated fields: 11 name/checked
         ' pairs in 0-21, then captain (22), opening bowler 1 (23), opening bowler 2 (24) and
-        ' wicketkeeper (25).
-        Dim ReadFileArr() As String = IO.File.ReadAllLines(Args)(1).Split(",")
+        ' wicketkeeper (25). A file with no second line reads as one empty field.
+        Dim ReadFileArr() As String = If(IO.File.ReadAllLines(Args).ElementAtOrDefault(1), "").Split(",")
         If ReadFileArr.Length <> 26 Then
             MBox("The file is corrupt, insufficient players on team.", MessageBoxButton.OK, MessageBoxImage.Warning)
             Exit Sub
         End If
         'Checks the player names in the file are correct
-        Dim NamesCorrect As Boolean = False
-        ' Steps over the even fields 0-24, and NamesCorrect turns True as soon as any one of them
-        ' exactly matches a known player name.
-        For i = 0 To ReadFileArr.Length - 1 Step 2
+        Dim NamesCorrect As Integer = 0
+        ' Steps over the 11 player fields 0-20, and each must exactly match a known player name.
+        For i = 0 To 20 Step 2
             For Each e As Player In LoadUnload.CrArray
-                If e.CrName = ReadFileArr(i) Then NamesCorrect = True
+                If e.CrName = ReadFileArr(i) Then NamesCorrect += 1
             Next
         Next
-        If NamesCorrect = False Then
+        If NamesCorrect < 11 Then
             MessageBox.Show("File Corrupt, Incorrect Player Names")
             Exit Sub
         End If

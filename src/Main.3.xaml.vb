@@ -142,8 +142,9 @@ Partial Public Class Main
             Exit Sub
         End If
 
-        'Read the file, and Split the members into an array
-        Dim PlayerString() As String = System.IO.File.ReadAllLines(File)(1).Split(",")
+        'Read the file, and Split the members into an array. A file with no second line reads as
+        'one empty field.
+        Dim PlayerString() As String = If(System.IO.File.ReadAllLines(File).ElementAtOrDefault(1), "").Split(",")
 
         'Array contains pairs of player name and boolean. Must have 11 pairs + Captain + Wicket + 2 Openers = 26
         If PlayerString.Length <> 26 Then
@@ -152,16 +153,15 @@ Partial Public Class Main
         End If
 
         'Validates that players from file are valid
-        Dim Valid As Boolean = False
-        ' One matching name at any even index is enough to set Valid; even indices also include 22
-        ' (captain) and 24 (opener 2).
-        For A As Integer = 0 To PlayerString.Length - 1 Step 2
+        Dim Valid As Integer = 0
+        ' Each of the 11 player names at the even indices 0-20 must match a player.
+        For A As Integer = 0 To 20 Step 2
             For Each B As Player In CrArray
-                If B.CrName = PlayerString(A) Then Valid = True
+                If B.CrName = PlayerString(A) Then Valid += 1
             Next
         Next
 
-        If Not Valid Then
+        If Valid < 11 Then
             System.Windows.MessageBox.Show("File Corrupt, Incorrect Player Names")
             Exit Sub
         End If

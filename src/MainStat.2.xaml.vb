@@ -186,22 +186,22 @@ Partial Public Class MainStat
         End If
 
         ' Only the second line is read. The first line is the version header written by SaveTeam.
-        Dim Data As String() = System.IO.File.ReadAllLines(File)(1).Split(","c)
+        ' A file with no second line reads as one empty field.
+        Dim Data As String() = If(System.IO.File.ReadAllLines(File).ElementAtOrDefault(1), "").Split(","c)
         If Not Data.Length = 26 Then
             MBox("The file is corrupt, insufficient players on team.", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return
         End If
-        Dim Exist As Boolean = False
-        ' Step 2 over 26 fields visits 0 to 24, which includes the captain (22) and second opener
-        ' (24). Exist becomes True if any one of these names is in CrArray.
-        For x = 0 To Data.Length - 1 Step 2
+        Dim Exist As Integer = 0
+        ' The eleven player fields 0 to 20 are tested, and each must be a name in CrArray.
+        For x = 0 To 20 Step 2
             For Each Play As Player In CrArray
                 If Play.CrName = Data(x) Then
-                    Exist = True
+                    Exist += 1
                 End If
             Next
         Next
-        If Not Exist Then
+        If Exist < 11 Then
             MessageBox.Show("File Corrupt, Incorrect Player Names")
             Return
         End If

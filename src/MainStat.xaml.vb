@@ -415,26 +415,26 @@ Partial Public Class MainStat
 
         ' Only the second line of the file is read. It holds 26 comma-separated fields: 11
         ' name/flag pairs in fields 0 to 21, then the captain, opening bowler 1, opening bowler 2
-        ' and wicket keeper in fields 22 to 25.
-        Dim MainSplit As String() = File.ReadAllLines(Args).ElementAt(1).Split(",")
+        ' and wicket keeper in fields 22 to 25. A file with no second line reads as one empty field.
+        Dim MainSplit As String() = If(File.ReadAllLines(Args).ElementAtOrDefault(1), "").Split(",")
 
         If Not MainSplit.Length = 26 Then
             '   The file is corrupt
             LoadUnload.MBox("The file is corrupt, insufficient players on team.", , MessageBoxImage.Warning)
             Exit Sub
         End If
-        Dim bool As Boolean = False
-        ' Every even field from 0 to 24 is checked, and the check passes if at least one of them
-        ' exactly matches a known player name.
-        For i = 0 To MainSplit.Length - 1 Step 2
+        Dim bool As Integer = 0
+        ' The 11 player fields 0 to 20 are checked, and each must exactly match a known player
+        ' name.
+        For i = 0 To 20 Step 2
             For Each Donor In LoadUnload.CrArray
                 If Donor.CrName = MainSplit(i) Then
-                    bool = True
+                    bool += 1
                 End If
             Next
         Next
 
-        If bool = False Then
+        If bool < 11 Then
             MessageBox.Show("File Corrupt, Incorrect Player Names")
             Exit Sub
         End If
