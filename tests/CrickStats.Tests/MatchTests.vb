@@ -73,7 +73,7 @@ Public Class MatchTests
             Dim Card As ArrayList = Batting.Innings1.BowlingScoreCard
             NoBalls += Total(Card, 8, 6, 4)
             ' A no ball, like a wide, is bowled again, so each over has six balls besides them.
-            Assert.Equal(CInt(13 * 6 + Total(Card, 8, 6, 4) + Total(Card, 8, 7, 4)), Text.RegularExpressions.Regex.Matches(Bowled, vbNewLine & "Ball ").Count)
+            Assert.Equal(CInt(13 * 6 + Total(Card, 8, 6, 4) + Total(Card, 8, 7, 4)), Text.RegularExpressions.Regex.Matches(Bowled, vbCrLf & "Ball ").Count)
         Next
         SharedData.PitchCondition = Pitch
         Assert.True(NoBalls > 0)
