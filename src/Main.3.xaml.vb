@@ -386,7 +386,7 @@ Partial Public Class Main
                 'Checks for Bad Data
             Else
                 'Creates Array of words
-                Dim PlayerString() As String = IO.File.ReadAllLines(O.FileName)(1).Split(",")
+                Dim PlayerString() As String = If(IO.File.ReadAllLines(O.FileName).ElementAtOrDefault(1), "").Split(",")
                 'Sees if there are enough players
                 If PlayerString.Length <> 26 Then
                     MBox("The File Is Corrupt - Corrupt Data", MessageBoxButton.OK, MessageBoxImage.Information)

@@ -432,7 +432,7 @@ Partial Public Class MainStat
             MBox("The file is corrupt, not correct data on file", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return
         End If
-        Dim InFile As String = System.IO.File.ReadAllLines(Open.FileName)(1)
+        Dim InFile As String = If(System.IO.File.ReadAllLines(Open.FileName).ElementAtOrDefault(1), "")
 
         Dim All() As String = InFile.Split(","c) 'Split It Up
         If All.Length <> 26 Then
