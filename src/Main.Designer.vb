@@ -1,4 +1,0 @@
-Partial Class Main
-    Inherits System.Windows.Window
-
-End Class
