@@ -50,7 +50,7 @@ Public Class BattingSummaryStats
         Return If(stats1 Is Nothing Or stats2 Is Nothing, False, stats1.Runs < stats2.Runs)
     End Operator
 
-    Public Sub New(ByVal name As String, ByVal runs As Integer, ByVal fours As Integer, ByVal sixes As Integer, ByVal out As Boolean, ByVal balls As Integer)
+    Public Sub New(ByVal name As String, ByVal runs As Integer, ByVal fours As Integer, ByVal sixes As Integer, ByVal notOut As Boolean, ByVal balls As Integer)
         _PlayerName = name
         _Runs = runs
         ' The first innings is the high score by definition.
@@ -58,7 +58,7 @@ Public Class BattingSummaryStats
         _Fours = fours
         _Sixes = sixes
         _Balls = balls
-        If Not out Then _OutCount += 1
+        If Not notOut Then _OutCount += 1
         ' A score of 100 or more counts only as a hundred, never also as a fifty. For example, 120
         ' adds one hundred and no fifty.
         If runs >= 100 Then
@@ -68,17 +68,17 @@ Public Class BattingSummaryStats
         End If
     End Sub
 
-    Public Sub Update(ByVal runs As Integer, ByVal fours As Integer, ByVal sixes As Integer, ByVal out As Boolean, ByVal balls As Integer)
+    Public Sub Update(ByVal runs As Integer, ByVal fours As Integer, ByVal sixes As Integer, ByVal notOut As Boolean, ByVal balls As Integer)
         _Runs += runs
         ' A strictly higher score replaces the best. An equal score keeps the earlier innings.
         If runs > _HighScore Then
             _HighScore = runs
-            _HighScoreOut = out
+            _HighScoreOut = notOut
         End If
         _Fours += fours
         _Sixes += sixes
         _Balls += balls
-        If Not out Then _OutCount += 1
+        If Not notOut Then _OutCount += 1
         If runs >= 100 Then
             _Hundreds += 1
         ElseIf runs >= 50 Then

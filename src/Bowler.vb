@@ -4,12 +4,12 @@ Public Class Bowler
 
     Public Property BowlName As String
 
-    Public Function Commentary(ByVal Current) As String
+    Public Function Commentary(ByVal Wickets) As String
         If Not CommentaryStatus Then
             Return ""
         Else
             ' Only a value of 5 yields a celebration line.
-            If Current = 5 Then
+            If Wickets = 5 Then
                 Return My.Resources.BowlingCelebration.Split(vbCrLf)(rnd.Next(0, My.Resources.BowlingCelebration.Split(vbCrLf).Length)).Replace("BOWLER",
                                                                                                                    BowlName).Trim
             Else
@@ -22,9 +22,9 @@ Public Class Bowler
     ''' The last CrArray entry with a matching name wins; with no match Stats stays Nothing.
     ''' </summary>
     Public Sub New(ByVal BowlerName As String)
-        For Each T As Player In LoadUnload.CrArray
-            If T.CrName = BowlerName Then
-                Stats = T
+        For Each CrPlayer As Player In LoadUnload.CrArray
+            If CrPlayer.CrName = BowlerName Then
+                Stats = CrPlayer
             End If
         Next
         Me.BowlName = BowlerName

@@ -109,7 +109,7 @@ Public Class Innings
                         UpdateBattingScorecard(_CrBatsman2, Wicket.Shorthand)
                     End If
                     ' Run outs are not credited to the bowler.
-                    If Wicket.ct <> "runout" Then
+                    If Wicket.Dismissal <> "runout" Then
                         CrOver.Wickets += 1
                         ' The scorecard total covers earlier overs only, so this over's wickets
                         ' are added to pick the bowler's commentary line for this wicket.

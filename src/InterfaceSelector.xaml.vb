@@ -23,8 +23,8 @@ Public Class InterfaceSelector
     ''' This also runs on a click of RadInt1, which closes this window.
     ''' </summary>
     Public Sub SwitchForm() Handles InterfaceStyle1.KeyDown, RadInt1.Click
-        Dim setting As New ISelect
-        setting.Show()
+        Dim Selection As New ISelect
+        Selection.Show()
         Me.Close()
     End Sub
 End Class

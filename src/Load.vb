@@ -22,14 +22,12 @@ Module Load
     ''' Appends every public static brush from Brushes to CrColours, so calling it twice duplicates
     ''' the list.
     ''' </summary>
-    Public Sub GetInternalPlayers()
-        Dim b As Type = GetType(Brushes)
+    Public Sub LoadColours()
         'PROPER WAY TO GET COLORS USING REFLECTION:
-        Dim pInfoList As PropertyInfo() = b.GetProperties(BindingFlags.Public Or BindingFlags.Static)
+        Dim pInfoList As PropertyInfo() = GetType(Brushes).GetProperties(BindingFlags.Public Or BindingFlags.Static)
         For Each pInfo As PropertyInfo In pInfoList
             ' Static properties need no target instance, so Nothing is passed.
-            Dim col As SolidColorBrush = DirectCast(pInfo.GetValue(Nothing, Nothing), SolidColorBrush)
-            CrColours.Add(col)
+            CrColours.Add(DirectCast(pInfo.GetValue(Nothing, Nothing), SolidColorBrush))
         Next pInfo
     End Sub
 

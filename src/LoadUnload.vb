@@ -5,7 +5,7 @@ Module LoadUnload
     ''' CrArray holds every player, and the team lists and CrBr hold the same Player objects.
     ''' GetInternalPlayers only appends, so calling it twice duplicates every entry.
     ''' </summary>
-    Public CrArray As New List(Of CrickStats.Player)
+    Public CrArray As New List(Of Player)
     Public CrAu As New List(Of Player)
     Public CrEN As New List(Of Player)
     Public CrIn As New List(Of Player)
@@ -19,7 +19,7 @@ Module LoadUnload
     Public CrBr As New List(Of Player)
     Public TeamInt As New List(Of String)
     Public CommandArgs = Nothing
-    Public conint As Integer
+    Public PlayersLoaded As Integer
     Public ArgStop As Integer = 0
     Public CrText() As String
     Public playercount As Integer = 0
@@ -45,16 +45,16 @@ Module LoadUnload
         ' Splitting on line feed alone leaves any carriage return on each piece. An empty piece
         ' after a trailing line feed is also passed to Player.
         CrText = My.Resources.Players.Split(Chr(10))
-        For Each i In CrText
-            Dim tempplayer As New Player(i)
+        For Each PlayerLine In CrText
+            Dim tempplayer As New Player(PlayerLine)
             CrArray.Add(tempplayer)
-            Dim Brdate() As String
+            Dim SplitDOB() As String
             ' The birth date is read as day then month, and the year is ignored. For example,
             ' "05/11/1980" matches on 5 November, because Val turns "05" into 5. Dates without "/"
             ' never count as birthdays.
             If tempplayer.CrBirth.Contains("/") Then
-                Brdate = tempplayer.CrBirth.Split("/")
-                If Val(Brdate(0)) = Val(Format(Now, "dd")) And Val(Brdate(1)) = Val(Format(Now, "MM")) Then
+                SplitDOB = tempplayer.CrBirth.Split("/")
+                If Val(SplitDOB(0)) = Val(Format(Now, "dd")) And Val(SplitDOB(1)) = Val(Format(Now, "MM")) Then
                     CrBr.Add(tempplayer)
                 End If
             End If
@@ -84,7 +84,7 @@ Module LoadUnload
 
         Next
         ' This is set only after the whole list has been processed.
-        conint = 1
+        PlayersLoaded = 1
     End Sub
 
     ''' <summary>

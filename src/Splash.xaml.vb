@@ -6,7 +6,7 @@ Public Class Application
     ''' <summary>
     ''' Built when the Application object is constructed, so before OnStartup runs.
     ''' </summary>
-    Dim Window As New Splash
+    Dim SplashWindow As New Splash
 
     Public Sub New()
         MyBase.New()
@@ -25,7 +25,7 @@ Public Class Application
         ' OnStartupNextInstance.
         CommandArgs = e.Args
 
-        Window.Show()
+        SplashWindow.Show()
 
     End Sub
 End Class

@@ -7,8 +7,8 @@ Public Class Startup
     Public Shared Sub Main(ByVal args() As String)
         ' Replaces the WPF-generated Main. STAThread is required because WPF runs on a
         ' single-threaded apartment.
-        Dim Application As SingleInstanceHandler = New SingleInstanceHandler()
-        Application.Run(args)
+        Dim Handler As SingleInstanceHandler = New SingleInstanceHandler()
+        Handler.Run(args)
     End Sub
 
 End Class

@@ -6,7 +6,7 @@ Public Class WicketType
     ''' <summary>
     ''' Holds the dismissal code set by SetProperties, such as "lbw" or "runout".
     ''' </summary>
-    Public Property ct As String
+    Public Property Dismissal As String
         Get
             Return _WicketType
         End Get
@@ -18,11 +18,11 @@ Public Class WicketType
     Public Property Shorthand As String
 
     Public Sub New(ByVal WicketKeeper As String, ByVal opposition As List(Of Player), ByVal bowler As String, ByVal BowlerType As String)
-        Dim x = SharedData.rnd.Next(1, 17)
+        Dim Draw = SharedData.rnd.Next(1, 17)
         ' Draws 1 to 16, so bowled is 4 in 16, lbw 5, caught by a fielder 3, and keeper catch,
         ' caught and bowled, stumped and run out 1 each.
         If CommentaryStatus Then
-            Select Case x
+            Select Case Draw
                 Case 1, 2, 3, 4
                     Dim str() As String
                     ' Any bowler type other than "Fast", medium pace included, gets spin
@@ -81,7 +81,7 @@ Public Class WicketType
         Else
             ' Without commentary only the scorecard notation is built, and the bowler name is not
             ' trimmed.
-            Select Case x
+            Select Case Draw
                 Case 1, 2, 3, 4
                     SetProperties("bowled", "Wicket!", " b. " & bowler)
                 Case 5, 6, 7, 8, 9
@@ -107,9 +107,9 @@ Public Class WicketType
     ''' <summary>
     ''' Writes the backing fields directly, setting all three values together.
     ''' </summary>
-    Public Sub SetProperties(ByVal WicketTypes As String, ByVal Commentarys As String, ByVal Shorthands As String)
-        Me._Commentary = Commentarys
-        Me._WicketType = WicketTypes
-        Me._Shorthand = Shorthands
+    Public Sub SetProperties(ByVal Dismissal As String, ByVal Commentary As String, ByVal Shorthand As String)
+        Me._Commentary = Commentary
+        Me._WicketType = Dismissal
+        Me._Shorthand = Shorthand
     End Sub
 End Class

@@ -12,8 +12,8 @@ Public Class RulesTests
             Dim Kinds As New HashSet(Of String)
             For Draw As Integer = 1 To 400
                 Dim Wicket As New WicketType(Keeper, Fielders, Bowler, BowlerType)
-                Kinds.Add(Wicket.ct)
-                Select Case Wicket.ct
+                Kinds.Add(Wicket.Dismissal)
+                Select Case Wicket.Dismissal
                     Case "bowled"
                         Assert.Equal(" b. " & Bowler, Wicket.Shorthand)
                     Case "lbw"

@@ -7,7 +7,7 @@
 ''' </summary>
 Module Sides
     Public Sub LoadPlayers()
-        If LoadUnload.conint = 0 Then LoadUnload.GetInternalPlayers()
+        If LoadUnload.PlayersLoaded = 0 Then LoadUnload.GetInternalPlayers()
     End Sub
 
     ''' <summary>
