@@ -7,7 +7,7 @@ Imports Microsoft.Win32
 Partial Public Class Main
     Inherits System.Windows.Window
 
-#Region "Variables"
+#Region "Moving And Adding Players"
     Private Sub MoveTo(List As ListBox)
         If List.SelectedItems.Count = 0 Then Exit Sub
         ' Moving needs at least two players; an empty list has already exited above because
@@ -17,25 +17,25 @@ Partial Public Class Main
             Exit Sub
         End If
 
-        Dim E As String = InputBox("Please Insert The Number You Want To Insert At", My.Application.Info.Title, "1")
-        If E = "" Then Exit Sub
+        Dim Input As String = InputBox("Please Insert The Number You Want To Insert At", My.Application.Info.Title, "1")
+        If Input = "" Then Exit Sub
 
-        If Not IsNumeric(E) Then
+        If Not IsNumeric(Input) Then
             MBox("Input Must Be Numeric. ", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Exit Sub
         End If
 
-        If (CDbl(E) < 1) Or (CDbl(E) > List.Items.Count) Then
-            MBox("Number Was Out Of Range(" & CStr(1) & " - " & CStr(List.Items.Count) & "). ", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+        If (CDbl(Input) < 1) Or (CDbl(Input) > List.Items.Count) Then
+            MBox("Number Was Out Of Range(1 - " & List.Items.Count & "). ", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Exit Sub
         End If
 
-        Dim B As CheckBox = CType(List.SelectedItem, CheckBox)
+        Dim MovedPlayer As CheckBox = CType(List.SelectedItem, CheckBox)
         List.Items.RemoveAt(List.SelectedIndex)
-        ' The item is removed before inserting, so the 1-based number E becomes index E-1 in the
-        ' shorter list. For example, with 11 players, entering 11 appends at index 10. CInt rounds
+        ' The item is removed before inserting, so the 1-based number Input becomes index Input-1 in
+        ' the shorter list. For example, with 11 players, entering 11 appends at index 10. CInt rounds
         ' fractional input, so "2.6" goes to index 2.
-        List.Items.Insert(CInt(CDbl(E) - 1), B)
+        List.Items.Insert(CInt(CDbl(Input) - 1), MovedPlayer)
     End Sub
 
     Private Sub TeamAdd(List As ListBox, PlayerCount As Label)
@@ -46,10 +46,10 @@ Partial Public Class Main
         If PlayerBox.SelectedItems.Count = 0 Then Exit Sub 'Nothing selected, nothing to add
 
         'Duplicate player check. VERY VERY IMPORTANT.
-        For Each C As CheckBox In List.Items
+        For Each ExistingPlayer As CheckBox In List.Items
             ' The dragged or selected item is a name, and team entries are CheckBoxes wrapping
             ' that name, so the comparison is on Content.
-            If C.Content = PlayerBox.SelectedItem Then
+            If ExistingPlayer.Content = PlayerBox.SelectedItem Then
                 MBox("Cannot have duplicate player. ", MessageBoxButton.OK, MessageBoxImage.Exclamation)
                 Exit Sub
             End If
@@ -73,10 +73,10 @@ Partial Public Class Main
             T2WicketKeeper.Items.Add(PlayerBox.SelectedItem)
         End If
 
-        Dim A As New CheckBox
-        A.Content = PlayerBox.SelectedItem
+        Dim PlayerCheck As New CheckBox
+        PlayerCheck.Content = PlayerBox.SelectedItem
 
-        List.Items.Add(A)
+        List.Items.Add(PlayerCheck)
         ' Keeps the label in step with the list, which the check at the top of this method relies
         ' on.
         PlayerCount.Content = List.Items.Count
@@ -132,19 +132,19 @@ Partial Public Class Main
             MBox("You can only drag one file on at a time", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Exit Sub
         End If
-        Dim File As String
+        Dim FilePath As String
 
-        File = Files(0)
+        FilePath = Files(0)
 
         ' The extension comparison is case-sensitive, so ".CSTT" is rejected.
-        If Not File.Substring(File.Length - 5) = ".cstt" Then
+        If Not FilePath.Substring(FilePath.Length - 5) = ".cstt" Then
             MBox("File Was Not Of Correct Format", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Exit Sub
         End If
 
         'Read the file, and Split the members into an array. A file with no second line reads as
         'one empty field.
-        Dim PlayerString() As String = If(System.IO.File.ReadAllLines(File).ElementAtOrDefault(1), "").Split(",")
+        Dim PlayerString() As String = If(System.IO.File.ReadAllLines(FilePath).ElementAtOrDefault(1), "").Split(",")
 
         'Array contains pairs of player name and boolean. Must have 11 pairs + Captain + Wicket + 2 Openers = 26
         If PlayerString.Length <> 26 Then
@@ -155,9 +155,9 @@ Partial Public Class Main
         'Validates that players from file are valid
         Dim Valid As Integer = 0
         ' Each of the 11 player names at the even indices 0-20 must match a player.
-        For A As Integer = 0 To 20 Step 2
-            For Each B As Player In CrArray
-                If B.CrName = PlayerString(A) Then Valid += 1
+        For i As Integer = 0 To 20 Step 2
+            For Each CrPlayer As Player In CrArray
+                If CrPlayer.CrName = PlayerString(i) Then Valid += 1
             Next
         Next
 
@@ -175,19 +175,19 @@ Partial Public Class Main
         Opening2.Items.Clear()
 
         'Populates system
-        For A As Integer = 0 To 20 Step 2
-            ' Names are trimmed here and at 199-202, so each selected role matches an entry added
-            ' to the combo boxes.
-            Dim B As String = PlayerString(A).Trim
-            Dim C As New CheckBox
-            C.Content = B
+        For i As Integer = 0 To 20 Step 2
+            ' Names are trimmed here and where the roles are selected below, so each selected role
+            ' matches an entry added to the combo boxes.
+            Dim PlayerName As String = PlayerString(i).Trim
+            Dim PlayerCheck As New CheckBox
+            PlayerCheck.Content = PlayerName
             ' Fails for any text other than a Boolean string such as "True"/"False".
-            If CType(PlayerString(A + 1), Boolean) Then C.IsChecked = True
-            List.Items.Add(C)
-            Captain.Items.Add(B)
-            WicketKeeper.Items.Add(B)
-            Opening1.Items.Add(B)
-            Opening2.Items.Add(B)
+            If CType(PlayerString(i + 1), Boolean) Then PlayerCheck.IsChecked = True
+            List.Items.Add(PlayerCheck)
+            Captain.Items.Add(PlayerName)
+            WicketKeeper.Items.Add(PlayerName)
+            Opening1.Items.Add(PlayerName)
+            Opening2.Items.Add(PlayerName)
         Next
 
         Captain.SelectedItem = PlayerString(22).Trim
@@ -203,20 +203,20 @@ Partial Public Class Main
     ''' so the later choice wins for the same player.
     ''' </summary>
     Private Sub T1SelectionChanged(sender As Object, e As System.Windows.Controls.SelectionChangedEventArgs) Handles T1OpeningBowler1.SelectionChanged, T1OpeningBowler2.SelectionChanged
-        For Each A As CheckBox In Team1Box.Items
+        For Each PlayerCheck As CheckBox In Team1Box.Items
             ' sender is late-bound, so selecteditem is resolved at run time on whichever combo box
             ' raised the event.
-            If A.Content = sender.selecteditem Then
-                A.IsChecked = True
+            If PlayerCheck.Content = sender.selecteditem Then
+                PlayerCheck.IsChecked = True
                 Exit For
             End If
         Next
     End Sub
 
     Private Sub T2SelectionChanged(sender As Object, e As System.Windows.Controls.SelectionChangedEventArgs) Handles T2OpeningBowler1.SelectionChanged, T2OpeningBowler2.SelectionChanged
-        For Each A As CheckBox In Team2Box.Items
-            If A.Content = sender.selecteditem Then
-                A.IsChecked = True
+        For Each PlayerCheck As CheckBox In Team2Box.Items
+            If PlayerCheck.Content = sender.selecteditem Then
+                PlayerCheck.IsChecked = True
                 Exit For
             End If
         Next
@@ -226,18 +226,18 @@ Partial Public Class Main
     ''' This is the reverse of the opener handler: the keeper's checkbox is cleared.
     ''' </summary>
     Private Sub T1WicketKeeperSelectionChanged()
-        For Each A As CheckBox In Team1Box.Items
-            If A.Content = T1WicketKeeper.SelectedItem Then
-                A.IsChecked = False
+        For Each PlayerCheck As CheckBox In Team1Box.Items
+            If PlayerCheck.Content = T1WicketKeeper.SelectedItem Then
+                PlayerCheck.IsChecked = False
                 Exit For
             End If
         Next
     End Sub
 
     Private Sub T2WicketKeeperSelectionChanged()
-        For Each A As CheckBox In Team2Box.Items
-            If A.Content = T2WicketKeeper.SelectedItem Then
-                A.IsChecked = False
+        For Each PlayerCheck As CheckBox In Team2Box.Items
+            If PlayerCheck.Content = T2WicketKeeper.SelectedItem Then
+                PlayerCheck.IsChecked = False
                 Exit For
             End If
         Next
@@ -341,17 +341,17 @@ Partial Public Class Main
     Private Sub SaveTeam(List As ListBox, Captain As ComboBox, WicketKeeper As ComboBox, OpeningBowler1 As ComboBox, OpeningBowler2 As ComboBox)
         If Validate(List, Captain, WicketKeeper, OpeningBowler1, OpeningBowler2) = False Then Exit Sub
 
-        Dim S As New SaveFileDialog
-        S.Filter = "CrickStat Team File|*.cstt"
-        S.ShowDialog()
+        Dim SaveDialog As New SaveFileDialog
+        SaveDialog.Filter = "CrickStat Team File|*.cstt"
+        SaveDialog.ShowDialog()
         ' A cancelled dialog leaves FileName empty.
-        If S.FileName = "" Then Exit Sub
+        If SaveDialog.FileName = "" Then Exit Sub
 
         Dim TeamString As String = "CrickStats File Version 1.0" & Environment.NewLine
-        For Each A As CheckBox In List.Items
+        For Each PlayerCheck As CheckBox In List.Items
             ' Each player adds two fields, name then "True"/"False", each followed by a comma; the
             ' loaders read these back with CType(..., Boolean).
-            TeamString &= A.Content & "," & A.IsChecked & ","
+            TeamString &= PlayerCheck.Content & "," & PlayerCheck.IsChecked & ","
         Next
         ' Eleven players give fields 0-21, so captain, opener 1, opener 2 and wicket keeper land
         ' at indices 22, 23, 24 and 25 (26 fields in all).
@@ -360,23 +360,23 @@ Partial Public Class Main
         ' No trailing newline is written, so the file holds exactly one line break (CR LF after
         ' the header); OpenTeam relies on this when it expects Split(Chr(13)) to give exactly 2
         ' parts.
-        System.IO.File.WriteAllText(S.FileName, TeamString)
+        System.IO.File.WriteAllText(SaveDialog.FileName, TeamString)
         MBox("Team Saved Succesfully.", MessageBoxButton.OK, MessageBoxImage.Information)
     End Sub
 
     Private Sub OpenTeam(List As ListBox, Captain As ComboBox, WicketKeeper As ComboBox, OpeningBowler1 As ComboBox, OpeningBowler2 As ComboBox, UpdateLabel As Label)
-        Dim O As New OpenFileDialog
-        O.Filter = "CrickStat Team File|*.cstt"
-        O.ShowDialog()
+        Dim OpenDialog As New OpenFileDialog
+        OpenDialog.Filter = "CrickStat Team File|*.cstt"
+        OpenDialog.ShowDialog()
 
         ' An empty FileName means the dialog was cancelled, so nothing happens.
-        If O.FileName = "" Then
-        ElseIf O.FileName.Substring(O.FileName.Length - 4, 4) <> "cstt" Then
+        If OpenDialog.FileName = "" Then
+        ElseIf OpenDialog.FileName.Substring(OpenDialog.FileName.Length - 4, 4) <> "cstt" Then
             'Checks to see if File is of .cstt or not
             MBox("The file is not of the correct format.", MessageBoxButton.OK, MessageBoxImage.Exclamation)
         Else
             'Checks to see if file can be read
-            Dim FileString As String = IO.File.ReadAllText(O.FileName)
+            Dim FileString As String = IO.File.ReadAllText(OpenDialog.FileName)
 
             If FileString = "" Then
                 MBox("File Contains No Data!", MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -386,7 +386,7 @@ Partial Public Class Main
                 'Checks for Bad Data
             Else
                 'Creates Array of words
-                Dim PlayerString() As String = If(IO.File.ReadAllLines(O.FileName).ElementAtOrDefault(1), "").Split(",")
+                Dim PlayerString() As String = If(IO.File.ReadAllLines(OpenDialog.FileName).ElementAtOrDefault(1), "").Split(",")
                 'Sees if there are enough players
                 If PlayerString.Length <> 26 Then
                     MBox("The File Is Corrupt - Corrupt Data", MessageBoxButton.OK, MessageBoxImage.Information)
@@ -395,9 +395,9 @@ Partial Public Class Main
                     Dim Valid As Integer = 0 'Should be 11 once finished
                     ' Even indices 0-20 are the 11 players. Every match with CrArray counts, and at
                     ' least 11 are needed.
-                    For A As Integer = 0 To 20 Step 2
-                        For Each B As Player In CrArray
-                            If B.CrName = PlayerString(A) Then Valid = Valid + 1
+                    For i As Integer = 0 To 20 Step 2
+                        For Each CrPlayer As Player In CrArray
+                            If CrPlayer.CrName = PlayerString(i) Then Valid = Valid + 1
                         Next
                     Next
 
@@ -415,18 +415,18 @@ Partial Public Class Main
                     OpeningBowler2.Items.Clear()
 
                     'Populates system
-                    For A As Integer = 0 To 20 Step 2
+                    For i As Integer = 0 To 20 Step 2
                         ' Unlike DragAdd, names are not trimmed; files written by SaveTeam contain
                         ' no spaces around commas.
-                        Dim B As String = PlayerString(A)
-                        Dim C As New CheckBox
-                        C.Content = B
-                        If CType(PlayerString(A + 1), Boolean) Then C.IsChecked = True
-                        List.Items.Add(C)
-                        Captain.Items.Add(B)
-                        WicketKeeper.Items.Add(B)
-                        OpeningBowler1.Items.Add(B)
-                        OpeningBowler2.Items.Add(B)
+                        Dim PlayerName As String = PlayerString(i)
+                        Dim PlayerCheck As New CheckBox
+                        PlayerCheck.Content = PlayerName
+                        If CType(PlayerString(i + 1), Boolean) Then PlayerCheck.IsChecked = True
+                        List.Items.Add(PlayerCheck)
+                        Captain.Items.Add(PlayerName)
+                        WicketKeeper.Items.Add(PlayerName)
+                        OpeningBowler1.Items.Add(PlayerName)
+                        OpeningBowler2.Items.Add(PlayerName)
                     Next
 
                     Captain.SelectedItem = PlayerString(22)
