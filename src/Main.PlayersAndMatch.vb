@@ -14,15 +14,15 @@ Partial Public Class Main
     Private Sub LoadPlayerSelection(ByVal CountryArr As List(Of Player), ByVal SBoxText As String)
         PlayerBox.Items.Clear() 'Clears player selection box
         If SBoxText <> "" Then 'Checks to see if anything has been typed in search box
-            For Each e As Player In CountryArr
+            For Each crPlayer As Player In CountryArr
                 ' Case-insensitive substring match, so "ten" finds a name containing "Ten".
-                If e.CrName.ToLower.Contains(SBoxText.ToLower) = True Then 'If the array contains the text
-                    PlayerBox.Items.Add(e.CrName) 'Add it to the playerbox
+                If crPlayer.CrName.ToLower.Contains(SBoxText.ToLower) = True Then 'If the array contains the text
+                    PlayerBox.Items.Add(crPlayer.CrName) 'Add it to the playerbox
                 End If
             Next
         Else 'If the search box IS empty show all in array
-            For Each e As Player In CountryArr
-                PlayerBox.Items.Add(e.CrName)
+            For Each crPlayer As Player In CountryArr
+                PlayerBox.Items.Add(crPlayer.CrName)
             Next
         End If
     End Sub
@@ -74,7 +74,7 @@ Partial Public Class Main
             If Val(monthbox.Text) > 0 And Val(monthbox.Text) < 13 Then
                 For Each item In LoadUnload.CrText
                     Dim SplitItem() As String = item.Split(",")
-                    Dim CNameDOB As String = SplitItem(0)
+                    Dim PlayerName As String = SplitItem(0)
                     ' Field 33 of a CrText line is the birth date, day first, e.g. "15/7/1980"
                     ' matches day 15, month 7, and Val("07") gives 7, so leading zeros still
                     ' match. Lines without "/" are skipped.
@@ -82,7 +82,7 @@ Partial Public Class Main
                         Dim SplitDOB() As String = SplitItem(33).Split("/")
                         If Val(SplitDOB(0)) = Val(daybox.Text) And _
                             Val(SplitDOB(1)) = Val(monthbox.Text) Then
-                            Birthday.Items.Add(CNameDOB)
+                            Birthday.Items.Add(PlayerName)
                         End If
                     End If
                 Next
@@ -288,14 +288,14 @@ Partial Public Class Main
             If item = "-i" Or item = "/i" Then
                 ' Size of the running executable in bytes, e.g. 3145728 bytes / 1024 / 1024 = 3 MB
                 ' below.
-                Dim filebytestrings As String = File.ReadAllBytes(Environment.GetCommandLineArgs(0)).Length.ToString
+                Dim FileSize As Integer = File.ReadAllBytes(Environment.GetCommandLineArgs(0)).Length
                 MBox(My.Application.Info.Title & " - Made by Belvodex and Norberel" & vbNewLine & _
                     "Version: " & My.Application.Info.Version.Major.ToString & "." & _
                     My.Application.Info.Version.Minor.ToString & "." & _
                     My.Application.Info.Version.Build.ToString & "." & _
                     My.Application.Info.Version.Revision.ToString & Environment.NewLine & _
                     "Working Set RAM: " & (My.Application.Info.WorkingSet / 1024 / 1024).ToString & Environment.NewLine & _
-                    "Program Size: " & (CDbl(filebytestrings) / 1024 / 1024).ToString & " MB", MessageBoxButton.OK, MessageBoxImage.Information)
+                    "Program Size: " & (FileSize / 1024 / 1024).ToString & " MB", MessageBoxButton.OK, MessageBoxImage.Information)
                 LoadUnload.ArgStop = 1
             ElseIf item = "-a" Or item = "/a" Then
                 Dim NewAdminWindow As New Admin
@@ -355,8 +355,8 @@ Partial Public Class Main
         Dim NamesCorrect As Integer = 0
         ' Steps over the 11 player fields 0-20, and each must exactly match a known player name.
         For i = 0 To 20 Step 2
-            For Each e As Player In LoadUnload.CrArray
-                If e.CrName = ReadFileArr(i) Then NamesCorrect += 1
+            For Each crPlayer As Player In LoadUnload.CrArray
+                If crPlayer.CrName = ReadFileArr(i) Then NamesCorrect += 1
             Next
         Next
         If NamesCorrect < 11 Then

@@ -58,8 +58,8 @@ Partial Public Class Main
         CountryList.SelectedIndex = 0
 
         ' Each entry in CrBr contributes only its CrName, in the order of CrBr.
-        For Each qwe As Player In LoadUnload.CrBr
-            Me.BirthdayBox.Items.Add(qwe.CrName)
+        For Each crPlayer As Player In LoadUnload.CrBr
+            Me.BirthdayBox.Items.Add(crPlayer.CrName)
         Next
 
         ' This is read after everything above has run. PlayerBox was emptied at the start of this
@@ -74,17 +74,16 @@ Partial Public Class Main
     ''' </summary>
     Sub GetInternalPlayersInfo(ByVal PlayerName As String)
 
-        Dim PlayersString() As String = LoadUnload.CrText
-        For Each s4 As String In PlayersString
+        For Each PlayerLine As String In LoadUnload.CrText
             ' The name field must equal PlayerName. If names repeat, later matches overwrite the
             ' labels and the last matching line wins. If nothing matches, the labels are left
             ' unchanged.
-            If s4.Split(","c)(0) = PlayerName Then
+            If PlayerLine.Split(","c)(0) = PlayerName Then
                 ' The split has no quoting, so no field may contain a comma. Indices 1 to 36 are
                 ' read below, which means a matching line needs at least 37 fields or an
                 ' IndexOutOfRangeException is thrown partway through, with some labels already
                 ' updated.
-                Dim PlayerInfo() As String = s4.Split(","c)
+                Dim PlayerInfo() As String = PlayerLine.Split(","c)
                 ' The displayed name is the argument, not field 0 of the matched line.
                 Me.StName.Content = PlayerName
                 ' Field 1 is stored as a code and turned into display text by ReturnCountryCode.

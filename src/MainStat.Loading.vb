@@ -78,13 +78,11 @@ Partial Public Class MainStat : Inherits Elysium.Controls.Window
         ' number: 0 loads the team into the first team's controls, and any other number loads it
         ' into the second's.
         For Each s As String In TeamInt
-            ' VB names are not case-sensitive, so aS would read as the keyword As; the brackets
-            ' make it a plain variable name.
-            Dim [aS]() As String = s.Split(",")
-            If [aS](0) = 0 Then
-                LoadTeamThroughArgs([aS](1), T1Captain, T1WicketKeeper, T1OpeningBowler1, T1OpeningBowler2, Team1Box, TPlayer1)
+            Dim TeamFields() As String = s.Split(",")
+            If TeamFields(0) = 0 Then
+                LoadTeamThroughArgs(TeamFields(1), T1Captain, T1WicketKeeper, T1OpeningBowler1, T1OpeningBowler2, Team1Box, TPlayer1)
             Else
-                LoadTeamThroughArgs([aS](1), T2Captain, T2WicketKeeper, T2OpeningBowler1, T2OpeningBowler2, Team2Box, TPlayer2)
+                LoadTeamThroughArgs(TeamFields(1), T2Captain, T2WicketKeeper, T2OpeningBowler1, T2OpeningBowler2, Team2Box, TPlayer2)
             End If
         Next
         ' Clearing both makes the CommandArgs check above return early if this handler runs again,

@@ -136,8 +136,8 @@ Partial Public Class MainStat
                     ' Birth dates without "/" are skipped. In the rest, the first field is the day
                     ' and the second the month, so "15/4/..." matches day 15 and month 4.
                     If Donor.CrBirth.Contains("/") = True Then
-                        Dim tests() As String = Donor.CrBirth.Split("/")
-                        If Val(tests(0)) = Val(daybox.Text) And Val(tests(1)) = Val(monthbox.Text) Then
+                        Dim SplitDOB() As String = Donor.CrBirth.Split("/")
+                        If Val(SplitDOB(0)) = Val(daybox.Text) And Val(SplitDOB(1)) = Val(monthbox.Text) Then
                             Birthday.Items.Add(Donor.CrName)
                         End If
                     End If
@@ -357,14 +357,13 @@ Partial Public Class MainStat
             If item = "-i" Or item = "/i" Then
                 ' Argument 0 is the running executable's own path, so this is its size in bytes.
                 Dim length As Integer = File.ReadAllBytes(Environment.GetCommandLineArgs(0)).Length
-                Dim program As String = length.ToString
                 ' Sizes are divided by 1024 twice to give megabytes, e.g. 2097152 bytes shows as 2
                 ' MB.
-                LoadUnload.MBox("" & My.Application.Info.Title & " - Made by Jordan and Casey" & vbNewLine & "Version: " & My.Application.Info.Version.Major.ToString & "." & My.Application.Info.Version.Minor.ToString & "." & My.Application.Info.Version.Build.ToString & "." & My.Application.Info.Version.Revision.ToString & Environment.NewLine & "Working Set RAM: " & (My.Application.Info.WorkingSet / 1024 / 1024).ToString & Environment.NewLine & "Program Size: " & (CDbl(program) / 1024 / 1024).ToString & " MB")
+                LoadUnload.MBox(My.Application.Info.Title & " - Made by Jordan and Casey" & vbNewLine & "Version: " & My.Application.Info.Version.Major.ToString & "." & My.Application.Info.Version.Minor.ToString & "." & My.Application.Info.Version.Build.ToString & "." & My.Application.Info.Version.Revision.ToString & Environment.NewLine & "Working Set RAM: " & (My.Application.Info.WorkingSet / 1024 / 1024).ToString & Environment.NewLine & "Program Size: " & (length / 1024 / 1024).ToString & " MB")
                 LoadUnload.ArgStop = 1
             ElseIf item = "-a" Or item = "/a" Then
-                Dim adminface As New Admin
-                adminface.Show()
+                Dim NewAdminWindow As New Admin
+                NewAdminWindow.Show()
                 LoadUnload.ArgStop = 1
             ElseIf item.Contains("cstt") Then
                 '   Load from extension. "Please Select A Team To Load Into...Team 1,2, or Cancel"
@@ -423,18 +422,18 @@ Partial Public Class MainStat
             LoadUnload.MBox("The file is corrupt, insufficient players on team.", , MessageBoxImage.Warning)
             Exit Sub
         End If
-        Dim bool As Integer = 0
+        Dim NamesCorrect As Integer = 0
         ' The 11 player fields 0 to 20 are checked, and each must exactly match a known player
         ' name.
         For i = 0 To 20 Step 2
             For Each Donor In LoadUnload.CrArray
                 If Donor.CrName = MainSplit(i) Then
-                    bool += 1
+                    NamesCorrect += 1
                 End If
             Next
         Next
 
-        If bool < 11 Then
+        If NamesCorrect < 11 Then
             MessageBox.Show("File Corrupt, Incorrect Player Names")
             Exit Sub
         End If
