@@ -721,58 +721,57 @@ Public Class Match
         Dim MoM As String = ""
         Dim MWPlayer As String = ""
         Dim HSPlayer As String = ""
-        Dim MOMDone As Integer
-        Dim WK As Integer
+        Dim HighestScore As Integer
+        Dim MostWickets As Integer
         Dim MWRuns, HSBalls As Integer
         ' The thresholds start high and drop on each pass until something qualifies. Bowlers need
         ' more than 5 wickets, then more than 4, and so on. Batters need more than 100 runs, then
-        ' more than 80. Once a threshold is below zero every row qualifies, so both loops end. WK
-        ' and MOMDone, with the runs and balls that break ties, are passed ByRef and keep the best
-        ' figures over all cards and passes.
+        ' more than 80. Once a threshold is below zero every row qualifies, so both loops end.
+        ' MostWickets and HighestScore, with the runs and balls that break ties, are passed ByRef
+        ' and keep the best figures over all cards and passes.
         Dim UsedWickets As Integer = 5
         Dim HS As Integer = 100
         While Wickets = ""
-            Wickets += LoadBowlingSummary(_Team1.Innings1.BowlingScoreCard, UsedWickets, WK, MWPlayer, MWRuns)
-            Wickets += LoadBowlingSummary(_Team2.Innings1.BowlingScoreCard, UsedWickets, WK, MWPlayer, MWRuns)
-            Wickets += LoadBowlingSummary(_Team1.Innings2.BowlingScoreCard, UsedWickets, WK, MWPlayer, MWRuns)
-            Wickets += LoadBowlingSummary(_Team2.Innings2.BowlingScoreCard, UsedWickets, WK, MWPlayer, MWRuns)
+            Wickets += LoadBowlingSummary(_Team1.Innings1.BowlingScoreCard, UsedWickets, MostWickets, MWPlayer, MWRuns)
+            Wickets += LoadBowlingSummary(_Team2.Innings1.BowlingScoreCard, UsedWickets, MostWickets, MWPlayer, MWRuns)
+            Wickets += LoadBowlingSummary(_Team1.Innings2.BowlingScoreCard, UsedWickets, MostWickets, MWPlayer, MWRuns)
+            Wickets += LoadBowlingSummary(_Team2.Innings2.BowlingScoreCard, UsedWickets, MostWickets, MWPlayer, MWRuns)
             UsedWickets = UsedWickets - 1
         End While
         While BattingScore = ""
-            BattingScore += LoadBattingSummary(_Team1.Innings1.BattingScoreCard, HS, HSPlayer, MOMDone, HSBalls)
-            BattingScore += LoadBattingSummary(_Team2.Innings1.BattingScoreCard, HS, HSPlayer, MOMDone, HSBalls)
-            BattingScore += LoadBattingSummary(_Team1.Innings2.BattingScoreCard, HS, HSPlayer, MOMDone, HSBalls)
-            BattingScore += LoadBattingSummary(_Team2.Innings2.BattingScoreCard, HS, HSPlayer, MOMDone, HSBalls)
+            BattingScore += LoadBattingSummary(_Team1.Innings1.BattingScoreCard, HS, HSPlayer, HighestScore, HSBalls)
+            BattingScore += LoadBattingSummary(_Team2.Innings1.BattingScoreCard, HS, HSPlayer, HighestScore, HSBalls)
+            BattingScore += LoadBattingSummary(_Team1.Innings2.BattingScoreCard, HS, HSPlayer, HighestScore, HSBalls)
+            BattingScore += LoadBattingSummary(_Team2.Innings2.BattingScoreCard, HS, HSPlayer, HighestScore, HSBalls)
             HS = HS - 20
         End While
         ' The best bowler is man of the match only when nobody reached 100 and the bowler took
         ' more than 3 wickets. Otherwise the top scorer is picked, so 5 wickets against a top
         ' score of 87 picks the bowler.
-        If MOMDone < 100 And WK > 3 Then
+        If HighestScore < 100 And MostWickets > 3 Then
             'Most wickets decides the man of the match
             MoM = MWPlayer
         Else : MoM = HSPlayer
         End If
         RaiseEvent SummaryLoaded(MoM, BattingScore, Wickets)
     End Sub
-    Private Function LoadBowlingSummary(ByVal CrArray As ArrayList, ByVal WicketCount As Integer, ByRef MostWickets As String, ByRef MWPlayer As String, ByRef Wickets As Integer) As String
+    Private Function LoadBowlingSummary(ByVal CrArray As ArrayList, ByVal WicketCount As Integer, ByRef MostWickets As String, ByRef MWPlayer As String, ByRef BestRuns As Integer) As String
         Dim FutureVals As String = ""
         Dim Overs As Integer = 0
         ' Starts at 8 to skip the header and steps one bowler row at a time, stopping at the byes
         ' cells.
         For i As Integer = 8 To CrArray.Count - 1 Step 8
             If CrArray(i) = "Byes" Or CrArray(i) = "Leg Byes" Then Exit For
-            ' On equal wickets the bowler who gave away fewer runs is kept. Wickets here holds the
-            ' runs (offset 3) of the current best.
+            ' On equal wickets the bowler who gave away fewer runs (offset 3) is kept.
             If CrArray(i + 4) > MostWickets Then
                 MostWickets = CrArray(i + 4)
-                Wickets = CrArray(i + 3)
+                BestRuns = CrArray(i + 3)
                 MWPlayer = CrArray(i)
                 Overs = CrArray(i + 1)
             ElseIf CrArray(i + 4) = MostWickets Then
-                If CrArray(i + 3) < Wickets Then
+                If CrArray(i + 3) < BestRuns Then
                     MostWickets = CrArray(i + 4)
-                    Wickets = CrArray(i + 3)
+                    BestRuns = CrArray(i + 3)
                     MWPlayer = CrArray(i)
                     Overs = CrArray(i + 1)
                 End If
@@ -894,7 +893,7 @@ Public Class Match
     End Sub
     Public Sub SaveInnings(ByVal CrInnings As Innings, ByRef SaveString As String)
         Dim Runs As Integer = 0
-        Dim Dots As Integer = 0
+        Dim BallsFaced As Integer = 0
         Dim Four As Integer = 0
         Dim Six As Integer = 0
         SaveString += "<table style=""width:100%"">"
@@ -914,9 +913,7 @@ Public Class Match
                     If y = 2 Then
                         Runs += CrInnings.BattingScoreCard(i + 2)
                     ElseIf y = 3 Then
-                        ' Dots adds up balls faced, and the totals row uses it for the team strike
-                        ' rate.
-                        Dots += CrInnings.BattingScoreCard(i + 3)
+                        BallsFaced += CrInnings.BattingScoreCard(i + 3)
                     ElseIf y = 4 Then
                         Four += CrInnings.BattingScoreCard(i + 4)
                     ElseIf y = 5 Then
@@ -928,7 +925,7 @@ Public Class Match
                 SaveString += "<thead align=""left""><tr><th>Name</th><th>How Out</th><th>Run(s)</th><th>Ball(s)</th><th>Four(s)</th><th>Six(es)</th><th>Strike Rate</th></tr></thead>"
             End If
         Next
-        SaveString += "<tr><td></td><td>Totals</td><td>" & Runs & "</td><td>" & Dots & "</td><td>" & Four & "</td><td>" & Six & "</td><td>" & Math.Round(100 * Runs / Dots, 2)
+        SaveString += "<tr><td></td><td>Totals</td><td>" & Runs & "</td><td>" & BallsFaced & "</td><td>" & Four & "</td><td>" & Six & "</td><td>" & Math.Round(100 * Runs / BallsFaced, 2)
         SaveString += "</table><BR><BR>"
         'Bowling
         SaveString += "<table style=""width:100%"">"
