@@ -1189,8 +1189,7 @@ Public Class Innings
                 Else
                     DotCommentary = My.Resources.DotSpinCommentary.Split(vbCrLf)
                 End If
-                Dim DotCommentaryText As String = DotCommentary(rnd.Next(0, DotCommentary.Length)).Trim
-                Return New BallType(0, DotCommentaryText)
+                Return New BallType(0, DotCommentary(rnd.Next(0, DotCommentary.Length)).Trim)
             ElseIf RandomNumber < Six + Four + Three + Two + One + Dot + Wicket Then
                 Return New BallType("X", "Wicket") 'Wicket
             ElseIf RandomNumber < Six + Four + Three + Two + One + Dot + Wicket + 2 Then
@@ -1285,8 +1284,8 @@ Public Class Innings
         _BattingScoreCard.Add("Six(es)")
         _BattingScoreCard.Add("Strike Rate")
         ' Each batsman starts as "N/A" with five zeros, filling the 7 cells.
-        For Each Batsman As Player In CrTeam.BatStats
-            _BattingScoreCard.Add(Batsman.CrName)
+        For Each BatPlayer As Player In CrTeam.BatStats
+            _BattingScoreCard.Add(BatPlayer.CrName)
             _BattingScoreCard.Add("N/A")
             For i As Integer = 0 To 4
                 _BattingScoreCard.Add(0)

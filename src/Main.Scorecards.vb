@@ -99,7 +99,7 @@ Partial Public Class Main
         Next
         ' Drops the last character, which is the trailing comma, so "1-20" and "2-35" give
         ' "FoW:1-20,2-35". With no wickets it removes the colon instead and leaves "FoW".
-        lblFoW.Text = lblFoW.Text.ToString().Substring(0, lblFoW.Text.ToString().Length - 1)
+        lblFoW.Text = lblFoW.Text.Substring(0, lblFoW.Text.Length - 1)
 
         If Batting Then
             ' Rows start at 1, so row 0 is left free.

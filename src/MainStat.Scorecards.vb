@@ -65,15 +65,15 @@ Partial Public Class MainStat
 
         ' The two openers are ticked on the list itself, so they count as bowlers. The ticks
         ' stay even if a later check fails.
-        For Each x As CheckBox In List.Items
-            If x.Content = OpeningBowler1.SelectedItem Then
-                x.IsChecked = True
+        For Each ctrl As CheckBox In List.Items
+            If ctrl.Content = OpeningBowler1.SelectedItem Then
+                ctrl.IsChecked = True
             End If
-            If x.Content = OpeningBowler2.SelectedItem Then
-                x.IsChecked = True
+            If ctrl.Content = OpeningBowler2.SelectedItem Then
+                ctrl.IsChecked = True
             End If
 
-            If x.IsChecked = True Then
+            If ctrl.IsChecked = True Then
                 BowlingOptions += 1
             End If
         Next
@@ -106,7 +106,7 @@ Partial Public Class MainStat
         Next
         ' This drops the last character. With entries "1-10" and "2-25" the text is
         ' "FoW:1-10,2-25". With no entries it drops the colon and leaves "FoW".
-        lblFoW.Text = lblFoW.Text.ToString.Substring(0, lblFoW.Text.ToString.Length - 1)
+        lblFoW.Text = lblFoW.Text.Substring(0, lblFoW.Text.Length - 1)
 
         If Batting = True Then
 

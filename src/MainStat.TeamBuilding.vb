@@ -173,13 +173,13 @@ Partial Public Class MainStat
     End Sub
 
     Private Sub DragAdd(List As ListBox, Args As DragEventArgs, Captain As ComboBox, Opening1 As ComboBox, Opening2 As ComboBox, WicketKeeper As ComboBox, UpdateLabel As Label)
-        Dim FileName() As String = CType(CType(Args.Data.GetData(DataFormats.FileDrop), String()), String())
-        If Not FileName.Length = 1 Then
+        Dim Files() As String = DirectCast(Args.Data.GetData(DataFormats.FileDrop), String())
+        If Not Files.Length = 1 Then
             MBox("You can only drag one file on at a time", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return
         End If
 
-        Dim File As String = FileName(0)
+        Dim File As String = Files(0)
         If File.Substring(File.Length - 5) <> ".cstt" Then
             MBox("File Was Not Of Correct Format", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return

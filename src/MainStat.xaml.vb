@@ -246,7 +246,6 @@ Partial Public Class MainStat
         btnPrint.IsEnabled = False
         btnSaveResult.IsEnabled = False
         btnCal.Content = "Re-Calculate / Reset"
-        '   Resource print button
         BowlingData.Text = Nothing
         BattingData.Text = Nothing
         ' Summary data from the previous match is cleared before the new match starts.

@@ -190,17 +190,17 @@ Module PlayerRatings
     Function WKRatingCalc(ByVal Catches As Integer, ByVal Stumpings As Integer, ByVal Matches As Integer)
         ' Matches must be above zero. Otherwise the division is not finite and the conversion to
         ' Decimal throws. Example: 1.7 catches per match gives 25.
-        Dim BatterModifer As Decimal = 0
+        Dim KeeperRating As Decimal = 0
         Dim CatchesPerMatch As Decimal = Catches / Matches 'Catches Modifier
         Dim StumpingsPerMatch As Decimal 'Stumpings Modifier
         'Catch length is 3.4 - Catch average is above 0.7.
-        BatterModifer = CatchesPerMatch / 3.4 * 50 'Catches modifier will go up to a maximum of 50
+        KeeperRating = CatchesPerMatch / 3.4 * 50 'Catches modifier will go up to a maximum of 50
         StumpingsPerMatch = Stumpings / Matches
         ' 0.3 stumpings per match is worth 50, so 1.7 catches and 0.15 stumpings give 25 + 25 =
         ' 50. The sum can pass 100, so it is capped.
-        BatterModifer = BatterModifer + StumpingsPerMatch / 0.3 * 50
-        If BatterModifer > 100 Then Return 100
-        Return Math.Round(BatterModifer, 2)
+        KeeperRating = KeeperRating + StumpingsPerMatch / 0.3 * 50
+        If KeeperRating > 100 Then Return 100
+        Return Math.Round(KeeperRating, 2)
     End Function
     'Calculates Bowler ratings
     Function BowlRatingCalc(ByVal Matches As String, ByVal BowlAve As String, ByVal Economy As String, ByVal StrikeRate As String, ByVal FiveInnings As String, ByVal TenMatch As String)
@@ -219,12 +219,12 @@ Module PlayerRatings
         ' Examples: average 25 gives 60 - 12.5 = 47.5, economy 3 gives 20 - 10.5 = 9.5, and strike
         ' rate 50 gives 25 - 6.25 = 18.75. Five-wicket hauls in half the matches add 7.5. A
         ' Matches of "0" makes the ratio non-finite and CDec throws.
-        CalculatedBowlRating = CalculatedBowlRating + CDec(15 * BestFigModifier)
+        CalculatedBowlRating = CalculatedBowlRating + 15 * BestFigModifier
         'Applies a extra 10 ratings to any player that has taken 10 wickets in a match
         Dim TenMatchModifier As Decimal = CDec(Val(TenMatch) / Val(Matches))
         ' One ten-wicket match in 20 adds 0.5. The parts can reach 60 + 20 + 25 + 15 + 10 = 130
         ' before the cap.
-        CalculatedBowlRating = CalculatedBowlRating + CDec(TenMatchModifier * 10)
+        CalculatedBowlRating = CalculatedBowlRating + TenMatchModifier * 10
 
         If CalculatedBowlRating < 100 Then Return Math.Round(CalculatedBowlRating, 2) Else Return 100
 
@@ -252,11 +252,11 @@ Module PlayerRatings
         Dim CenturyModifier As Decimal = CDec(Val(Centuries) / Val(Matches))
         ' Each century per match is worth 40, so 10 in 50 matches adds 8. A Matches of "0" makes
         ' the ratio non-finite and CDec throws.
-        CalculatedBatRating = CalculatedBatRating + CDec((CenturyModifier * 1000) / 25)
+        CalculatedBatRating = CalculatedBatRating + (CenturyModifier * 1000) / 25
         'Calculates how many fifties they have scored.
         Dim FiftyModifier As Decimal = CDec(Val(Fifties) / Val(Matches))
         ' Each fifty per match is worth about 14.22, so 15 in 50 matches adds about 4.27.
-        CalculatedBatRating = CalculatedBatRating + CDec((FiftyModifier * 640) / 45)
+        CalculatedBatRating = CalculatedBatRating + (FiftyModifier * 640) / 45
 
         If CalculatedBatRating > 100 Then Return 100 Else Return Math.Round(CalculatedBatRating, 2)
 
