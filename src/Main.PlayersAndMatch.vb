@@ -9,7 +9,7 @@ Imports System.IO
 Partial Public Class Main
     Inherits Window
 
-#Region "Loading Countrys And Players In The Code Tab"
+#Region "Player Selection, Statistics And Birthdays"
     'Loads filtered array into the PlayerBox
     Private Sub LoadPlayerSelection(ByVal CountryArr As List(Of Player), ByVal SBoxText As String)
         PlayerBox.Items.Clear() 'Clears player selection box
@@ -97,7 +97,7 @@ Partial Public Class Main
     End Sub
 #End Region
 
-#Region "The Reset Button"
+#Region "Interface, Reset And File Association"
     'Registry
     Private Sub ChangeInt()
         ' The interface style is written before switching, and the new window is shown before this
